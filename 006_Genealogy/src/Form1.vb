@@ -13,6 +13,10 @@ Public Class Form1
 
     End Sub
 
+    <STAThread()> Shared Sub Main()
+        Application.Run(New Form1)
+    End Sub
+
     ''' <summary>
     ''' This holds the box last right-clicked and is read by the context menu handlers. It is typed
     ''' Object, so member access on it is late bound.
