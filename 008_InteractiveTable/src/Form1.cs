@@ -348,7 +348,7 @@ namespace InteractiveTable
             // Minus 1 keeps the one column inside the table's frame. The designer sets
             // TableColumnCount to 1, so Columns[0] exists.
             e.Table.ColumnWidth = e.Table.BoundingRect.Width - 1;
-            e.Table.Columns[0].ColumnStyle = ColumnStyle.AutoWidth;
+            e.Table.Columns[0].ColumnStyle = MindFusion.FlowChartX.ColumnStyle.AutoWidth;
         }
 
     }
