@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Reflection
 Imports MindFusion.FlowChartX
 Imports Genealogy
@@ -15,9 +14,9 @@ Imports Genealogy
 
     <SetUp()> Public Sub StartInCopy()
         home = Environment.CurrentDirectory
-        folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(folder)
-        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Genealogy.mdb"), Path.Combine(folder, "Genealogy.mdb"))
+        folder = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(folder)
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Genealogy.mdb"), IO.Path.Combine(folder, "Genealogy.mdb"))
         Environment.CurrentDirectory = folder
         Start()
     End Sub
@@ -25,7 +24,7 @@ Imports Genealogy
     <TearDown()> Public Sub CloseAndRemove()
         form.Close()
         Environment.CurrentDirectory = home
-        Directory.Delete(folder, True)
+        IO.Directory.Delete(folder, True)
     End Sub
 
     Private Sub Start()
