@@ -19,7 +19,9 @@ namespace MindFusion.FlowChartX
 			Pen = (Pen)chart.BoxPen.Clone();
 			Style = chart.BoxStyle;
 			shape = chart.DefaultShape;
+			// Box text wraps inside the box; the chart's NoWrap flag is kept for table cells only.
 			TextFormat = (StringFormat)chart.TextFormat.Clone();
+			TextFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
 			CustomDraw = chart.BoxCustomDraw;
 			HandlesStyle = chart.BoxHandlesStyle;
 			ShadowColor = chart.ShadowColor;
@@ -150,7 +152,7 @@ namespace MindFusion.FlowChartX
 				g.Restore(state);
 			}
 			if (text.Length > 0)
-				TextDraw.DrawText(g, text, Font ?? fc.Font, TextColor, TextFormat, tr, EnableStyledText);
+				TextDraw.DrawText(g, text, fc.DocFont(Font), TextColor, TextFormat, tr, EnableStyledText);
 			if (CustomDraw == CustomDraw.Additional) fc.RaiseDrawBox(this, g);
 		}
 

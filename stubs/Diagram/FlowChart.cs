@@ -479,9 +479,19 @@ namespace MindFusion.FlowChartX
 		protected override void OnResize(EventArgs e)
 		{
 			base.OnResize(e);
+			SetScroll(scrollX, scrollY, true);
+		}
+
+		protected override void OnClientSizeChanged(EventArgs e)
+		{
+			base.OnClientSizeChanged(e);
+			SetScroll(scrollX, scrollY, true);
+		}
+
+		protected override void OnLayout(LayoutEventArgs e)
+		{
+			base.OnLayout(e);
 			UpdateScrollBars();
-			PlaceHosts();
-			Invalidate();
 		}
 
 		/// <summary>Sets the document extents to the objects' bounds plus a margin.</summary>

@@ -250,7 +250,7 @@ namespace MindFusion.FlowChartX
 				}
 				return;
 			}
-			Font font = Font ?? fc.Font;
+			Font font = fc.DocFont(Font);
 			using (var path = GetOutline())
 			using (var pen = Pen.CreateGdiPen(rect))
 			{
@@ -314,7 +314,7 @@ namespace MindFusion.FlowChartX
 				else TextDraw.DrawPicture(g, cell.Picture, cell.PicturePos, pr, fc);
 			}
 			tr.Inflate(-0.5f, 0);
-			TextDraw.DrawText(g, cell.Text, header ? new Font(font, FontStyle.Bold) : font, cell.TextColor, cell.TextFormat, tr, true);
+			TextDraw.DrawText(g, header ? "<b>" + cell.Text + "</b>" : cell.Text, font, cell.TextColor, cell.TextFormat, tr, true);
 			if (CellFrameStyle != CellFrameStyle.None)
 			{
 				g.DrawRectangle(pen, cr.X, cr.Y, cr.Width, cr.Height);

@@ -14,7 +14,10 @@ namespace MindFusion.FlowChartX
 			if (string.IsNullOrEmpty(text) || font == null || r.Width <= 0 || r.Height <= 0) return;
 			if (!styled || text.IndexOf('<') < 0)
 			{
+				var state = g.Save();
+				g.IntersectClip(r);
 				using (var br = new System.Drawing.SolidBrush(color)) g.DrawString(text, font, br, r, fmt);
+				g.Restore(state);
 				return;
 			}
 			DrawStyled(g, text, font, color, fmt, r);

@@ -44,9 +44,196 @@ namespace MindFusion.FlowChartX.LayoutSystem
 		public bool KeepGroupLayout { get; set; }
 		public LayoutProgress Progress { get; set; }
 
+		private class T
+		{
+			public Node N; public List<T> Kids = new List<T>(); public int Level, Leaves;
+			public float B, D, Pos; // breadth size, depth size, breadth centre
+			public PointF C;         // radial centre
+		}
+
+		private bool Vertical { get { return Direction == TreeLayoutDirection.TopToBottom || Direction == TreeLayoutDirection.BottomToTop; } }
+
+		/// <summary>Places the nodes reachable from the root (or from every node without incoming arrows) in levels, and restyles their arrows.</summary>
 		public bool Arrange(FlowChart chart)
 		{
-			return false;
+			if (chart == null) return false;
+			var roots = new List<Node>();
+			if (Root != null) roots.Add(Root);
+			else
+				foreach (ChartObject o in chart.Objects)
+					if (o is Node n && n.Shown && Count(ReversedArrows ? n.OutgoingArrows : n.IncomingArrows) == 0 &&
+						Count(ReversedArrows ? n.IncomingArrows : n.OutgoingArrows) > 0) roots.Add(n);
+			if (roots.Count == 0) return false;
+			var seen = new HashSet<Node>();
+			var trees = new List<T>();
+			foreach (Node r in roots) if (!seen.Contains(r)) trees.Add(Build(r, 0, seen));
+			int total = seen.Count, done = 0;
+			RectangleF oldRoot = roots[0].BoundingRect;
+
+			// Level bands (depth sizes) shared by all trees.
+			var depth = new List<float>();
+			foreach (T t in trees) Bands(t, depth);
+			float gap = Math.Abs(LevelDistance);
+			var placed = new Dictionary<Node, RectangleF>();
+			float cursor = 0;
+			foreach (T t in trees)
+			{
+				if (Type == TreeLayoutType.Branch) Radial(t, gap);
+				else Place(t, 0);
+				var rects = new Dictionary<Node, RectangleF>();
+				Emit(t, depth, gap, rects);
+				RectangleF bb = Bounds(rects.Values);
+				// Trees of a forest go side by side along the breadth axis.
+				float shift = cursor - (Vertical ? bb.Left : bb.Top);
+				foreach (var kv in rects)
+				{
+					RectangleF r = kv.Value;
+					if (Vertical) r.X += shift; else r.Y += shift;
+					placed[kv.Key] = r;
+				}
+				cursor += (Vertical ? bb.Width : bb.Height) + 2 * NodeDistance;
+			}
+			// Where the whole drawing goes: the root keeps its place, or the top-left sits at the gaps.
+			RectangleF all = Bounds(placed.Values), root0 = placed[roots[0]];
+			float dx = KeepRootPosition ? oldRoot.X - root0.X : chart.DocExtents.Left + XGap - all.Left;
+			float dy = KeepRootPosition ? oldRoot.Y - root0.Y : chart.DocExtents.Top + YGap - all.Top;
+			foreach (var kv in placed)
+			{
+				RectangleF r = kv.Value; r.Offset(dx, dy);
+				kv.Key.BoundingRect = r;
+				Progress?.Invoke(++done, total);
+			}
+			foreach (Node n in placed.Keys)
+				foreach (Arrow a in n.OutgoingArrows)
+					if (placed.ContainsKey(a.Destination)) Restyle(a);
+			chart.Invalidate();
+			return true;
+		}
+
+		private static int Count(ArrowCollection c) { int k = 0; foreach (Arrow a in c) if (a.Origin != a.Destination) k++; return k; }
+
+		private T Build(Node n, int level, HashSet<Node> seen)
+		{
+			seen.Add(n);
+			RectangleF r = n.BoundingRect;
+			var t = new T { N = n, Level = level, B = Vertical ? r.Width : r.Height, D = Vertical ? r.Height : r.Width };
+			foreach (Arrow a in ReversedArrows ? n.IncomingArrows : n.OutgoingArrows)
+			{
+				Node c = ReversedArrows ? a.Origin : a.Destination;
+				if (c.Shown && !seen.Contains(c) && n.Expanded) t.Kids.Add(Build(c, level + 1, seen));
+			}
+			t.Leaves = 0;
+			foreach (T k in t.Kids) t.Leaves += k.Leaves;
+			if (t.Leaves == 0) t.Leaves = 1;
+			return t;
+		}
+
+		private static void Bands(T t, List<float> depth)
+		{
+			while (depth.Count <= t.Level) depth.Add(0);
+			depth[t.Level] = Math.Max(depth[t.Level], t.D);
+			foreach (T k in t.Kids) Bands(k, depth);
+		}
+
+		/// <summary>Places a subtree from 'start' along the breadth axis; returns where it ends. Balanced centres parents over their children, Cascading puts them at the near border.</summary>
+		private float Place(T t, float start)
+		{
+			if (t.Kids.Count == 0) { t.Pos = start + t.B / 2; return start + t.B; }
+			float cur = start;
+			foreach (T k in t.Kids) cur = Place(k, cur) + NodeDistance;
+			float end = cur - NodeDistance, width = end - start;
+			if (Type == TreeLayoutType.Cascading)
+			{
+				t.Pos = start + t.B / 2;
+				return Math.Max(end, start + t.B);
+			}
+			if (t.B > width)
+			{
+				foreach (T k in t.Kids) Shift(k, (t.B - width) / 2);
+				t.Pos = start + t.B / 2;
+				return start + t.B;
+			}
+			t.Pos = (t.Kids[0].Pos + t.Kids[t.Kids.Count - 1].Pos) / 2;
+			return end;
+		}
+
+		private static void Shift(T t, float d) { t.Pos += d; foreach (T k in t.Kids) Shift(k, d); }
+
+		/// <summary>Radial: the root in the middle, each level on a ring, each subtree in a wedge as wide as its share of leaves.</summary>
+		private void Radial(T root, float gap)
+		{
+			var all = new List<T>();
+			Collect(root, all);
+			float size = 0; var perLevel = new Dictionary<int, int>();
+			foreach (T t in all) { size = Math.Max(size, Math.Max(t.B, t.D)); perLevel[t.Level] = perLevel.ContainsKey(t.Level) ? perLevel[t.Level] + 1 : 1; }
+			var radius = new List<float> { 0 };
+			for (int l = 1; perLevel.ContainsKey(l); l++)
+			{
+				float need = perLevel[l] * (size + NodeDistance) / (float)(2 * Math.PI);
+				radius.Add(Math.Max(radius[l - 1] + size + gap, need));
+			}
+			Wedge(root, 0, 2 * Math.PI, radius);
+		}
+
+		private static void Collect(T t, List<T> all) { all.Add(t); foreach (T k in t.Kids) Collect(k, all); }
+
+		private static void Wedge(T t, double a0, double a1, List<float> radius)
+		{
+			double a = (a0 + a1) / 2;
+			float r = radius[t.Level];
+			t.C = new PointF((float)(r * Math.Cos(a)), (float)(r * Math.Sin(a)));
+			double cur = a0;
+			foreach (T k in t.Kids)
+			{
+				double w = (a1 - a0) * k.Leaves / t.Leaves;
+				Wedge(k, cur, cur + w, radius);
+				cur += w;
+			}
+		}
+
+		/// <summary>Turns breadth/level places into document rectangles for the direction.</summary>
+		private void Emit(T t, List<float> depth, float gap, Dictionary<Node, RectangleF> rects)
+		{
+			RectangleF r = t.N.BoundingRect;
+			if (Type == TreeLayoutType.Branch)
+				rects[t.N] = new RectangleF(t.C.X - r.Width / 2, t.C.Y - r.Height / 2, r.Width, r.Height);
+			else
+			{
+				float lv = 0;
+				for (int i = 0; i < t.Level; i++) lv += depth[i] + gap;
+				lv += (depth[t.Level] - t.D) / 2;
+				float b0 = t.Pos - t.B / 2;
+				switch (Direction)
+				{
+					case TreeLayoutDirection.TopToBottom: rects[t.N] = new RectangleF(b0, lv, r.Width, r.Height); break;
+					case TreeLayoutDirection.BottomToTop: rects[t.N] = new RectangleF(b0, -lv - r.Height, r.Width, r.Height); break;
+					case TreeLayoutDirection.LeftToRight: rects[t.N] = new RectangleF(lv, b0, r.Width, r.Height); break;
+					default: rects[t.N] = new RectangleF(-lv - r.Width, b0, r.Width, r.Height); break;
+				}
+			}
+			foreach (T k in t.Kids) Emit(k, depth, gap, rects);
+		}
+
+		private static RectangleF Bounds(IEnumerable<RectangleF> rects)
+		{
+			RectangleF b = RectangleF.Empty; bool first = true;
+			foreach (RectangleF r in rects) { b = first ? r : RectangleF.Union(b, r); first = false; }
+			return b;
+		}
+
+		/// <summary>Gives a tree arrow the layout's arrow style.</summary>
+		private void Restyle(Arrow a)
+		{
+			var o = Type == TreeLayoutType.Branch ? MindFusion.FlowChartX.Orientation.Auto :
+				Vertical ? MindFusion.FlowChartX.Orientation.Vertical : MindFusion.FlowChartX.Orientation.Horizontal;
+			switch (ArrowStyle)
+			{
+				case TreeLayoutArrowType.Straight: a.CascadeOrientation = o; a.SegmentCount = 1; a.Style = MindFusion.FlowChartX.ArrowStyle.Polyline; break;
+				case TreeLayoutArrowType.Cascading2: a.CascadeOrientation = o; a.SegmentCount = 2; a.Style = MindFusion.FlowChartX.ArrowStyle.Cascading; break;
+				case TreeLayoutArrowType.Cascading3: a.CascadeOrientation = o; a.SegmentCount = 3; a.Style = MindFusion.FlowChartX.ArrowStyle.Cascading; break;
+				case TreeLayoutArrowType.Rounded: a.CascadeOrientation = o; a.SegmentCount = 1; a.Style = MindFusion.FlowChartX.ArrowStyle.Bezier; break;
+				default: a.Route(); break;
+			}
 		}
 	}
 }
