@@ -68,6 +68,21 @@ namespace MindFusion.FlowChartX
 
 		private static float[] F(params float[] v) { return v; }
 
+		/// <summary>Points along an elliptic arc (degrees, clockwise from the x axis), followed by the extra points given.</summary>
+		private static float[] Arc(float cx, float cy, float rx, float ry, float from, float to, params float[] more)
+		{
+			var f = new List<float>();
+			for (int i = 0; i <= 16; i++)
+			{
+				double a = (from + (to - from) * i / 16) * Math.PI / 180;
+				f.Add((float)(cx + rx * Math.Cos(a))); f.Add((float)(cy + ry * Math.Sin(a)));
+			}
+			f.AddRange(more);
+			return f.ToArray();
+		}
+
+		private static float[] Concat(float[] a, float[] b) { var f = new List<float>(a); f.AddRange(b); return f.ToArray(); }
+
 		private static float[] Star()
 		{
 			var f = new float[20];
@@ -108,11 +123,11 @@ namespace MindFusion.FlowChartX
 						Make("Pentagon", "P", F(50, 0, 100, 38, 81, 100, 19, 100, 0, 38)),
 						Make("Triangle", "P", F(50, 0, 100, 100, 0, 100)),
 						Make("Star", "P", Star()),
-						Make("Cylinder", "P", F(0, 10, 100, 10, 100, 90, 0, 90), "E", F(0, 0, 100, 20), "E", F(0, 80, 100, 20), "dE", F(0, 0, 100, 20)),
+						Make("Cylinder", "P", Concat(Arc(50, 10, 50, 10, 180, 360), Arc(50, 90, 50, 10, 0, 180)), "dL", Arc(50, 10, 50, 10, 180, 0)),
 						Make("Document", "P", Wave()),
 						Make("ManualInput", "P", F(0, 25, 100, 0, 100, 100, 0, 100)),
 						Make("Card", "P", F(20, 0, 100, 0, 100, 100, 0, 100, 0, 20)),
-						Make("Delay", "P", F(0, 0, 50, 0, 50, 100, 0, 100), "E", F(0, 0, 100, 100)),
+						Make("Delay", "P", Arc(50, 50, 50, 50, -90, 90, 0, 100, 0, 0)),
 						Make("Predefined", "P", F(0, 0, 100, 0, 100, 100, 0, 100), "dL", F(12, 0, 12, 100), "dL", F(88, 0, 88, 100)),
 						Make("RightArrow", "P", F(0, 25, 60, 25, 60, 0, 100, 50, 60, 100, 60, 75, 0, 75)),
 						Make("LeftArrow", "P", F(100, 25, 40, 25, 40, 0, 0, 50, 40, 100, 40, 75, 100, 75)),

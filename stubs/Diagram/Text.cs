@@ -69,12 +69,14 @@ namespace MindFusion.FlowChartX
 				return f;
 			};
 			bool wrap = (fmt.FormatFlags & StringFormatFlags.NoWrap) == 0;
-			var measure = StringFormat.GenericTypographic;
+			var measure = (StringFormat)StringFormat.GenericTypographic.Clone();
+			measure.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces;
 			// Lay the words out in lines.
 			var lines = new List<List<KeyValuePair<Run, RectangleF>>>();
 			var line = new List<KeyValuePair<Run, RectangleF>>();
-			float x = 0, lineH = font.GetHeight(g), space = g.MeasureString(" ", font, PointF.Empty, measure).Width;
-			if (space <= 0) space = font.Size / 3;
+			float x = 0, lineH = font.GetHeight(g);
+			float space = g.MeasureString("a a", font, PointF.Empty, measure).Width - g.MeasureString("aa", font, PointF.Empty, measure).Width;
+			if (space <= 0) space = font.Size / 4;
 			foreach (Run run in Parse(text, color))
 			{
 				if (run.Break) { lines.Add(line); line = new List<KeyValuePair<Run, RectangleF>>(); x = 0; continue; }
@@ -107,6 +109,7 @@ namespace MindFusion.FlowChartX
 			}
 			g.Restore(state);
 			foreach (var f in fonts.Values) f.Dispose();
+			measure.Dispose();
 		}
 
 		/// <summary>Draws an image in the rectangle placed as 'pos' says; the image keeps its pixel size unless fitted or stretched.</summary>
