@@ -66,18 +66,20 @@ Imports Genealogy
         UI.Drag(fc, Middle(a), Middle(b))
     End Sub
 
-    ' Right-clicks a box and picks an item of the context menu that opens, as a click on it does
-    ' (Mono runs the menu in a loop of its own until an item is chosen).
+    ' Right-clicks a box and picks an item of the context menu that opens, as a click on it does.
+    ' Mono runs the menu in a loop of its own, which takes the pick as a posted message.
     Private Sub PickFromMenu(ByVal b As Box, ByVal item As String)
         Dim menu As ContextMenu = UI.Field(Of ContextMenu)(form, "_cmBox")
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               t.Stop()
-                               Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-                               Dim tracker As Object = GetType(Menu).GetField("tracker", flags).GetValue(menu)
-                               tracker.GetType().GetMethod("ExecFocusedItem", flags).Invoke(tracker, New Object() {menu, UI.Field(Of MenuItem)(form, item)})
-                           End Sub
-        t.Start()
+        Dim pick As EventHandler = Nothing
+        pick = Sub()
+                   RemoveHandler menu.Popup, pick
+                   form.BeginInvoke(New MethodInvoker(Sub()
+                                                          Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                                                          Dim tracker As Object = GetType(Menu).GetField("tracker", flags).GetValue(menu)
+                                                          tracker.GetType().GetMethod("ExecFocusedItem", flags).Invoke(tracker, New Object() {menu, UI.Field(Of MenuItem)(form, item)})
+                                                      End Sub))
+               End Sub
+        AddHandler menu.Popup, pick
         UI.Click(fcx, Middle(b), MouseButtons.Right)
     End Sub
 
@@ -171,9 +173,14 @@ Imports Genealogy
         PickFromMenu(a, "_MenuItem2")
         For Each fc As FlowChart In New FlowChart() {fcx, fcxLocal}
             Dim arrow As Arrow = fc.Arrows(0)
+            Dim ends As New PointF((arrow.ControlPoints(0).X + arrow.ControlPoints(1).X) / 2, (arrow.ControlPoints(0).Y + arrow.ControlPoints(1).Y) / 2)
             For Each o As ChartObject In New ChartObject() {fc.Boxes(0), arrow}
-                UI.Click(fc, If(o Is arrow, Middle(fc.Boxes(0)), Middle(fc.Boxes(0))))
+                UI.Click(fc, If(o Is arrow, ends, Middle(fc.Boxes(0))))
+                Assert.AreSame(o, fc.ActiveObject)
+                UI.Call(fc, "OnKeyDown", New KeyEventArgs(Keys.Delete))
             Next
+            Assert.AreEqual(2, fc.Boxes.Count)
+            Assert.AreEqual(1, fc.Arrows.Count)
         Next
     End Sub
 
