@@ -72,9 +72,9 @@ namespace MindFusion.FlowChartX
 		}
 
 		/// <summary>Draws the shown objects in z-order, shadows first.</summary>
-		internal void DrawObjects(Graphics g, RectangleF view)
+		internal void DrawObjects(Graphics g, RectangleF view, bool shadows = true)
 		{
-			if (ShadowsStyle != ShadowsStyle.None)
+			if (shadows && ShadowsStyle != ShadowsStyle.None)
 				foreach (ChartObject o in objects)
 					if (o.Shown && !(o is Arrow) && Visible(o, view)) Draw(o, g, true);
 			foreach (ChartObject o in objects)

@@ -86,6 +86,15 @@ namespace MindFusion.FlowChartX
 			return f.ToArray();
 		}
 
+		/// <summary>(x, y) pairs of an elliptic arc, in 10-degree steps from angle a0 to a1 (y grows downwards).</summary>
+		private static float[] Arc(float cx, float cy, float rx, float ry, int a0, int a1, params float[] before)
+		{
+			var f = new List<float>(before);
+			for (int a = a0; a0 < a1 ? a <= a1 : a >= a1; a += a0 < a1 ? 10 : -10)
+			{ f.Add(cx + rx * (float)Math.Cos(a * Math.PI / 180)); f.Add(cy + ry * (float)Math.Sin(a * Math.PI / 180)); }
+			return f.ToArray();
+		}
+
 		private static List<ShapeTemplate> shapes;
 
 		/// <summary>The predefined shapes.</summary>
@@ -108,11 +117,12 @@ namespace MindFusion.FlowChartX
 						Make("Pentagon", "P", F(50, 0, 100, 38, 81, 100, 19, 100, 0, 38)),
 						Make("Triangle", "P", F(50, 0, 100, 100, 0, 100)),
 						Make("Star", "P", Star()),
-						Make("Cylinder", "P", F(0, 10, 100, 10, 100, 90, 0, 90), "E", F(0, 0, 100, 20), "E", F(0, 80, 100, 20), "dE", F(0, 0, 100, 20)),
+						// One outline each, so that no inner line shows.
+						Make("Cylinder", "P", Arc(50, 90, 50, 10, 0, 180, Arc(50, 10, 50, 10, 180, 360)), "dE", F(0, 0, 100, 20)),
 						Make("Document", "P", Wave()),
 						Make("ManualInput", "P", F(0, 25, 100, 0, 100, 100, 0, 100)),
 						Make("Card", "P", F(20, 0, 100, 0, 100, 100, 0, 100, 0, 20)),
-						Make("Delay", "P", F(0, 0, 50, 0, 50, 100, 0, 100), "E", F(0, 0, 100, 100)),
+						Make("Delay", "P", Arc(50, 50, 50, 50, -90, 90, 0, 100, 0, 0)),
 						Make("Predefined", "P", F(0, 0, 100, 0, 100, 100, 0, 100), "dL", F(12, 0, 12, 100), "dL", F(88, 0, 88, 100)),
 						Make("RightArrow", "P", F(0, 25, 60, 25, 60, 0, 100, 50, 60, 100, 60, 75, 0, 75)),
 						Make("LeftArrow", "P", F(100, 25, 40, 25, 40, 0, 0, 50, 40, 100, 40, 75, 100, 75)),
