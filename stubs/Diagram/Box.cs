@@ -109,15 +109,6 @@ namespace MindFusion.FlowChartX
 			return p;
 		}
 
-		internal override bool HitTest(PointF p, float tolerance)
-		{
-			if (!base.HitTest(p, tolerance)) return false;
-			if (Style == BoxStyle.Rectangle || Style == BoxStyle.SimpleGradient) return true;
-			using (var path = GetOutline())
-			using (var pen = new System.Drawing.Pen(Color.Black, tolerance * 2))
-				return path.IsVisible(p) || path.IsOutlineVisible(p, pen);
-		}
-
 		internal override void Draw(Graphics g, bool shadow)
 		{
 			if (shadow)

@@ -186,6 +186,7 @@ namespace MindFusion.FlowChartX
 			OnClick(EventArgs.Empty);
 			OnMouseClick(e);
 			bool dbl = dblClicks >= 2;
+			if (dbl) { OnDoubleClick(EventArgs.Empty); OnMouseDoubleClick(e); }
 			if (d == Drag.Expander) { ToggleExpand((Node)downObj); return; }
 			if (d == Drag.TableScroll)
 			{
@@ -255,7 +256,9 @@ namespace MindFusion.FlowChartX
 			if (target == null || (target == origin && !AllowRefLinks)) return;
 			if (!AllowLinksRepeat) foreach (Arrow x in origin.outgoing) if (x.Destination == target) return;
 			var a = new Arrow(this, origin, target);
+			// Creating asks for the new arrow, Attaching for joining it to the target node.
 			if (ArrowCreating != null) { var c = new AttachConfirmArgs(a, origin, target); ArrowCreating(this, c); if (!c.Confirm) return; }
+			if (ArrowAttaching != null) { var c = new AttachConfirmArgs(a, origin, target); ArrowAttaching(this, c); if (!c.Confirm) return; }
 			Add(a);
 			if (SelectAfterCreate) selection.Change(a);
 			ArrowCreated?.Invoke(this, new ArrowEventArgs(a));
