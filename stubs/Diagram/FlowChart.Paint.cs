@@ -46,8 +46,10 @@ namespace MindFusion.FlowChartX
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			Graphics g = e.Graphics;
-			SetDocTransform(g);
 			Size v = ViewSize;
+			if (hScroll.Visible && vScroll.Visible)
+				using (var br = new System.Drawing.SolidBrush(SystemColors.Control)) g.FillRectangle(br, v.Width, v.Height, ClientSize.Width - v.Width, ClientSize.Height - v.Height);
+			SetDocTransform(g);
 			var view = new RectangleF(scrollX, scrollY, v.Width / Scale, v.Height / Scale);
 			g.SetClip(view);
 			if (ExteriorBrush != null)
