@@ -68,6 +68,21 @@ namespace MindFusion.FlowChartX
 
 		private static float[] F(params float[] v) { return v; }
 
+		/// <summary>Points along an elliptic arc (degrees, clockwise from the x axis), followed by the extra points given.</summary>
+		private static float[] Arc(float cx, float cy, float rx, float ry, float from, float to, params float[] more)
+		{
+			var f = new List<float>();
+			for (int i = 0; i <= 16; i++)
+			{
+				double a = (from + (to - from) * i / 16) * Math.PI / 180;
+				f.Add((float)(cx + rx * Math.Cos(a))); f.Add((float)(cy + ry * Math.Sin(a)));
+			}
+			f.AddRange(more);
+			return f.ToArray();
+		}
+
+		private static float[] Concat(float[] a, float[] b) { var f = new List<float>(a); f.AddRange(b); return f.ToArray(); }
+
 		private static float[] Star()
 		{
 			var f = new float[20];
@@ -83,15 +98,6 @@ namespace MindFusion.FlowChartX
 		{
 			var f = new List<float> { 0, 0, 100, 0 };
 			for (int i = 0; i <= 20; i++) { f.Add(100 - i * 5); f.Add((float)(88 + 8 * Math.Sin(i * Math.PI / 10))); }
-			return f.ToArray();
-		}
-
-		/// <summary>(x, y) pairs of an elliptic arc, in 10-degree steps from angle a0 to a1 (y grows downwards).</summary>
-		private static float[] Arc(float cx, float cy, float rx, float ry, int a0, int a1, params float[] before)
-		{
-			var f = new List<float>(before);
-			for (int a = a0; a0 < a1 ? a <= a1 : a >= a1; a += a0 < a1 ? 10 : -10)
-			{ f.Add(cx + rx * (float)Math.Cos(a * Math.PI / 180)); f.Add(cy + ry * (float)Math.Sin(a * Math.PI / 180)); }
 			return f.ToArray();
 		}
 
@@ -117,8 +123,7 @@ namespace MindFusion.FlowChartX
 						Make("Pentagon", "P", F(50, 0, 100, 38, 81, 100, 19, 100, 0, 38)),
 						Make("Triangle", "P", F(50, 0, 100, 100, 0, 100)),
 						Make("Star", "P", Star()),
-						// One outline each, so that no inner line shows.
-						Make("Cylinder", "P", Arc(50, 90, 50, 10, 0, 180, Arc(50, 10, 50, 10, 180, 360)), "dE", F(0, 0, 100, 20)),
+						Make("Cylinder", "P", Concat(Arc(50, 10, 50, 10, 180, 360), Arc(50, 90, 50, 10, 0, 180)), "dL", Arc(50, 10, 50, 10, 180, 0)),
 						Make("Document", "P", Wave()),
 						Make("ManualInput", "P", F(0, 25, 100, 0, 100, 100, 0, 100)),
 						Make("Card", "P", F(20, 0, 100, 0, 100, 100, 0, 100, 0, 20)),
