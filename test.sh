@@ -7,7 +7,8 @@ dotnet build All.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed
 export MONO_IOMAP=all
 [ -e stubs/printer-setup.sh ] && { bash stubs/printer-setup.sh >/dev/null 2>&1 || true; }
 runner=~/.nuget/packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe
-dlls=$(ls tests/*/bin/Debug/*Tests.dll)
+# Each test project's own DLL only (VBTests/bin also holds a copy of CSharpTests.dll).
+dlls=$(for d in tests/*/; do n=$(basename "$d"); ls "$d"bin/Debug/"$n".dll 2>/dev/null; done)
 run=(mono "$runner" $dlls --inprocess --noresult)
 [ -n "${DISPLAY:-}" ] || run=(xvfb-run -a -s "-screen 0 1280x1024x24" "${run[@]}")
 out=$(mktemp)

@@ -127,7 +127,7 @@ namespace MindFusion.FlowChartX
 			{
 				using (var path = GetOutline())
 				{
-					if (Brush != null && !fc.NoInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
+					if (Brush != null && !fc.noInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
 					using (var pen = Pen.CreateGdiPen(rect)) g.DrawPath(pen, path);
 					if (shape != null && (Style == BoxStyle.Shape || Style == BoxStyle.Custom))
 						using (var deco = shape.GetDecoration(rect))

@@ -57,7 +57,7 @@ namespace MindFusion.FlowChartX
 					g.FillRectangle(br, rect.X + fc.ShadowOffset, rect.Y + fc.ShadowOffset, rect.Width, rect.Height);
 				return;
 			}
-			if (Brush != null && !fc.NoInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillRectangle(br, rect);
+			if (Brush != null && !fc.noInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillRectangle(br, rect);
 			fc.RaisePaintControlHost(this, g);
 			using (var pen = Pen.CreateGdiPen(rect)) g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height);
 		}

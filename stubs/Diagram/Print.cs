@@ -30,7 +30,7 @@ namespace MindFusion.FlowChartX
 		private PrintOptions printOptions;
 		private PreviewOptions previewOptions;
 		/// <summary>Set while printing without interiors: nodes skip their fill.</summary>
-		internal bool NoInterior;
+		internal bool noInterior;
 		public PrintOptions PrintOptions { get { return printOptions ?? (printOptions = new PrintOptions()); } }
 		public PreviewOptions PreviewOptions { get { return previewOptions ?? (previewOptions = new PreviewOptions()); } }
 
@@ -45,7 +45,7 @@ namespace MindFusion.FlowChartX
 		private void Preview(bool askPrinter)
 		{
 			using (PrintDocument doc = CreatePrintDocument())
-			using (var dlg = new PrintPreviewDialog { Document = doc, Text = doc.DocumentName, Width = 800, Height = 600 })
+			using (var dlg = new PrintPreviewDialog { Document = doc, Width = 800, Height = 600 })
 			{
 				// Mono's preview tool bar (a ToolBar; .NET's is a ToolStrip that prints itself) leaves its Print button without effect.
 				foreach (Control c in dlg.Controls)
@@ -98,9 +98,9 @@ namespace MindFusion.FlowChartX
 			g.SmoothingMode = AntiAlias;
 			g.SetClip(area);
 			if (o.EnableBackground) using (var br = BackBrush.CreateGdiBrush(doc)) g.FillRectangle(br, area);
-			NoInterior = !o.EnableInterior;
+			noInterior = !o.EnableInterior;
 			try { DrawObjects(g, area, o.EnableShadows); }
-			finally { NoInterior = false; }
+			finally { noInterior = false; }
 			return index + 1 < cols * rows;
 		}
 	}

@@ -254,7 +254,7 @@ namespace MindFusion.FlowChartX
 			using (var path = GetOutline())
 			using (var pen = Pen.CreateGdiPen(rect))
 			{
-				if (Brush != null && !fc.NoInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
+				if (Brush != null && !fc.noInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
 				var state = g.Save();
 				g.SetClip(path, CombineMode.Intersect);
 				// Caption.
@@ -300,7 +300,7 @@ namespace MindFusion.FlowChartX
 
 		private void DrawCell(Graphics g, Cell cell, RectangleF cr, Font font, System.Drawing.Pen pen, bool header)
 		{
-			if (cell.Brush != null && !fc.NoInterior) using (var br = cell.Brush.CreateGdiBrush(cr)) g.FillRectangle(br, cr);
+			if (cell.Brush != null && !fc.noInterior) using (var br = cell.Brush.CreateGdiBrush(cr)) g.FillRectangle(br, cr);
 			RectangleF tr = cr;
 			if (cell.Picture != null)
 			{
