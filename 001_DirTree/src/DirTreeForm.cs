@@ -89,7 +89,7 @@ namespace DirTree
 			tree.Type = TreeLayoutType.Balanced;
             tree.Direction = TreeLayoutDirection.BottomToTop;
 			tree.ArrowStyle =TreeLayoutArrowType.Freeform;
-			tree.LevelDistance = -6.0f;
+			tree.LevelDistance = 6.0f;
 			tree.NodeDistance = 5.0f;
 			// Keeps the root box where buildTree placed it, at 6, 6.
 			tree.KeepRootPosition = true;

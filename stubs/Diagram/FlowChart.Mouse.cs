@@ -24,15 +24,14 @@ namespace MindFusion.FlowChartX
 		private TextBox editBox;
 		private ChartObject edited;
 
-		/// <summary>The topmost shown object at a document point, or null.</summary>
+		/// <summary>The topmost shown node at a document point, else the topmost arrow there, or null.</summary>
 		internal ChartObject ObjectAt(PointF p)
 		{
+			ChartObject n = NodeAt(p);
+			if (n != null) return n;
 			float tol = PixDoc(3);
 			for (int i = objects.Count - 1; i >= 0; i--)
-			{
-				ChartObject o = objects[i];
-				if (o.Shown && o.HitTest(p, o is Arrow ? tol : 0)) return o;
-			}
+				if (objects[i] is Arrow a && a.Shown && a.HitTest(p, tol)) return a;
 			return null;
 		}
 

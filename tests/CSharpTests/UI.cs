@@ -50,6 +50,18 @@ public static class UI
 		Application.DoEvents();
 	}
 
+	/// <summary>Closes the context menu once it pops up. Mono's menus hold the caller in a loop of their
+	/// own until they close, and run no timers there, so a worker thread asks the menu's window to hide.</summary>
+	public static void CloseMenu(ContextMenu menu)
+	{
+		new System.Threading.Thread(() =>
+		{
+			Control wnd;
+			while ((wnd = Field<Control>(menu, "Wnd")) == null || !wnd.IsHandleCreated) System.Threading.Thread.Sleep(50);
+			wnd.BeginInvoke((Action)(() => typeof(ContextMenu).GetMethod("Hide", All).Invoke(menu, null)));
+		}) { IsBackground = true }.Start();
+	}
+
 	/// <summary>Runs act on the next modal form that opens (a dialog or a message box).</summary>
 	public static void OnDialog(Action<Form> act)
 	{

@@ -73,7 +73,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			// Level bands (depth sizes) shared by all trees.
 			var depth = new List<float>();
 			foreach (T t in trees) Bands(t, depth);
-			float gap = Math.Abs(LevelDistance);
+			float gap = LevelDistance;
 			var placed = new Dictionary<Node, RectangleF>();
 			float cursor = 0;
 			foreach (T t in trees)
