@@ -75,9 +75,7 @@ namespace MindFusion.FlowChartX
 				g.MultiplyTransform(m);
 				g.SetClip(ext, CombineMode.Intersect);
 				using (var br = doc.BackBrush.CreateGdiBrush(ext)) g.FillRectangle(br, ext);
-				if (doc.ShadowsStyle != ShadowsStyle.None)
-					foreach (ChartObject o in doc.Objects) if (o.Shown) o.Draw(g, true);
-				foreach (ChartObject o in doc.Objects) if (o.Shown) o.Draw(g, false);
+				doc.DrawObjects(g, RectangleF.Empty);
 				g.Restore(state);
 
 				// The part of the document the chart shows.

@@ -17,7 +17,7 @@ namespace MindFusion.FlowChartX
 		private FlowChart doc;
 		private ShapeTemplate[] shapes;
 		private Color fillColor = Color.White;
-		private ShapeTemplate dragged;
+		private ShapeTemplate chosen, dragged;
 		private Point downAt;
 
 		public ShapeToolBar()
@@ -83,15 +83,15 @@ namespace MindFusion.FlowChartX
 				}
 				ImageList.Images.Add(bmp);
 				Buttons.Add(new ToolBarButton { ImageIndex = ImageList.Images.Count - 1, ToolTipText = shape.Id, Tag = shape,
-					Style = ToolBarButtonStyle.ToggleButton });
+					Style = ToolBarButtonStyle.ToggleButton, Pushed = shape == chosen });
 			}
 		}
 
 		protected override void OnButtonClick(ToolBarButtonClickEventArgs e)
 		{
 			base.OnButtonClick(e);
+			var shape = chosen = (ShapeTemplate)e.Button.Tag;
 			foreach (ToolBarButton b in Buttons) b.Pushed = b == e.Button;
-			var shape = (ShapeTemplate)e.Button.Tag;
 			if (doc == null) return;
 			doc.DefaultShape = shape;
 			doc.BoxStyle = BoxStyle.Shape;
@@ -117,6 +117,8 @@ namespace MindFusion.FlowChartX
 			ShapeTemplate shape = dragged;
 			dragged = null;
 			DoDragDrop(shape, DragDropEffects.Copy);
+			// The drag took the mouse-up, which leaves the button looking pressed: make the buttons anew.
+			Fill();
 		}
 
 		protected override void OnMouseUp(MouseEventArgs e)
