@@ -11,10 +11,10 @@ namespace MindFusion.FlowChartX
 		internal FlowChart fc;
 		private readonly ChartObjectCollection attached = new ChartObjectCollection();
 		// Per attached node: kind (0..3 corner, 10+ AttachToNode side, 100 arrow point), index, offset from the reference point.
-		private readonly Dictionary<ChartObject, Attachment> info = new Dictionary<ChartObject, Attachment>();
+		internal readonly Dictionary<ChartObject, Attachment> info = new Dictionary<ChartObject, Attachment>();
 		private bool visible = true;
 
-		private struct Attachment { public int Kind; public int Index; public float Dx, Dy; }
+		internal struct Attachment { public int Kind; public int Index; public float Dx, Dy; }
 
 		internal Group(FlowChart chart, ChartObject main) { fc = chart; MainObject = main; }
 

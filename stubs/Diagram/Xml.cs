@@ -28,7 +28,10 @@ namespace MindFusion.FlowChartX.Xml
 		public XmlWriter(FlowChart chart) { fc = chart; }
 		public XmlOptions Options { get; } = new XmlOptions();
 		public event SerializeTagEvent SerializeTag;
-		public void Write(string path) { }
+		public void Write(string path)
+		{
+			System.IO.File.WriteAllText(path, new Persist(fc) { Pictures = Options.WriteImages, TagEvent = SerializeTag, TagSender = this }.Save(true, fc.Objects));
+		}
 	}
 
 	public class XmlReader
@@ -36,6 +39,6 @@ namespace MindFusion.FlowChartX.Xml
 		private readonly FlowChart fc;
 		public XmlReader(FlowChart chart) { fc = chart; }
 		public event SerializeTagEvent DeserializeTag;
-		public void Read(string path) { }
+		public void Read(string path) { new Persist(fc) { TagEvent = DeserializeTag, TagSender = this }.Load(System.IO.File.ReadAllText(path), path); }
 	}
 }
