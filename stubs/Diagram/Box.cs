@@ -19,7 +19,9 @@ namespace MindFusion.FlowChartX
 			Pen = (Pen)chart.BoxPen.Clone();
 			Style = chart.BoxStyle;
 			shape = chart.DefaultShape;
+			// Box text wraps inside the box; the chart's NoWrap flag is kept for table cells only.
 			TextFormat = (StringFormat)chart.TextFormat.Clone();
+			TextFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
 			CustomDraw = chart.BoxCustomDraw;
 			HandlesStyle = chart.BoxHandlesStyle;
 			ShadowColor = chart.ShadowColor;
@@ -107,15 +109,6 @@ namespace MindFusion.FlowChartX
 			return p;
 		}
 
-		internal override bool HitTest(PointF p, float tolerance)
-		{
-			if (!base.HitTest(p, tolerance)) return false;
-			if (Style == BoxStyle.Rectangle || Style == BoxStyle.SimpleGradient) return true;
-			using (var path = GetOutline())
-			using (var pen = new System.Drawing.Pen(Color.Black, tolerance * 2))
-				return path.IsVisible(p) || path.IsOutlineVisible(p, pen);
-		}
-
 		internal override void Draw(Graphics g, bool shadow)
 		{
 			if (shadow)
@@ -150,7 +143,7 @@ namespace MindFusion.FlowChartX
 				g.Restore(state);
 			}
 			if (text.Length > 0)
-				TextDraw.DrawText(g, text, Font ?? fc.Font, TextColor, TextFormat, tr, EnableStyledText);
+				TextDraw.DrawText(g, text, fc.DocFont(Font), TextColor, TextFormat, tr, EnableStyledText);
 			if (CustomDraw == CustomDraw.Additional) fc.RaiseDrawBox(this, g);
 		}
 
