@@ -54,7 +54,9 @@ namespace MindFusion.FlowChartX
 				using (var br = ExteriorBrush.CreateGdiBrush(view)) g.FillRectangle(br, view);
 			RectangleF back = ExteriorBrush != null ? RectangleF.Intersect(view, docExtents) : view;
 			using (var br = BackBrush.CreateGdiBrush(docExtents)) g.FillRectangle(br, back);
+			DrawGrid(g, back);
 			DrawObjects(g, view);
+			DrawAnchors(g);
 			// Selection handles, expanders and the drag feedback.
 			float hs = PixDoc(7);
 			foreach (ChartObject o in selection.Objects)
