@@ -10,7 +10,14 @@ runner=~/.nuget/packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe
 # Each test project's own DLL only (VBTests/bin also holds a copy of CSharpTests.dll).
 dlls=$(for d in tests/*/; do n=$(basename "$d"); ls "$d"bin/Debug/"$n".dll 2>/dev/null; done)
 run=(mono "$runner" $dlls --inprocess --noresult)
-[ -n "${DISPLAY:-}" ] || run=(xvfb-run -a -s "-screen 0 1280x1024x24" "${run[@]}")
+if [ -z "${DISPLAY:-}" ]; then
+	# An Xvfb of our own, on a free display, used once its socket is there.
+	n=90; while [ -e /tmp/.X$n-lock ]; do n=$((n+1)); done
+	Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & xvfb=$!
+	trap 'kill $xvfb 2>/dev/null' EXIT
+	for i in $(seq 100); do [ -S /tmp/.X11-unix/X$n ] && break; sleep 0.1; done
+	export DISPLAY=:$n
+fi
 out=$(mktemp)
 "${run[@]}" 2>&1 | tee "$out"
 summary=$(grep -m1 "Test Count:" "$out")
