@@ -109,15 +109,6 @@ namespace MindFusion.FlowChartX
 			return p;
 		}
 
-		internal override bool HitTest(PointF p, float tolerance)
-		{
-			if (!base.HitTest(p, tolerance)) return false;
-			if (Style == BoxStyle.Rectangle || Style == BoxStyle.SimpleGradient) return true;
-			using (var path = GetOutline())
-			using (var pen = new System.Drawing.Pen(Color.Black, tolerance * 2))
-				return path.IsVisible(p) || path.IsOutlineVisible(p, pen);
-		}
-
 		internal override void Draw(Graphics g, bool shadow)
 		{
 			if (shadow)
@@ -136,7 +127,7 @@ namespace MindFusion.FlowChartX
 			{
 				using (var path = GetOutline())
 				{
-					if (Brush != null) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
+					if (Brush != null && !fc.noInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
 					using (var pen = Pen.CreateGdiPen(rect)) g.DrawPath(pen, path);
 					if (shape != null && (Style == BoxStyle.Shape || Style == BoxStyle.Custom))
 						using (var deco = shape.GetDecoration(rect))

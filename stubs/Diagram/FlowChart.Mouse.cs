@@ -24,15 +24,14 @@ namespace MindFusion.FlowChartX
 		private TextBox editBox;
 		private ChartObject edited;
 
-		/// <summary>The topmost shown object at a document point, or null.</summary>
+		/// <summary>The topmost shown node at a document point, else the topmost arrow there, or null.</summary>
 		internal ChartObject ObjectAt(PointF p)
 		{
+			ChartObject n = NodeAt(p);
+			if (n != null) return n;
 			float tol = PixDoc(3);
 			for (int i = objects.Count - 1; i >= 0; i--)
-			{
-				ChartObject o = objects[i];
-				if (o.Shown && o.HitTest(p, o is Arrow ? tol : 0)) return o;
-			}
+				if (objects[i] is Arrow a && a.Shown && a.HitTest(p, tol)) return a;
 			return null;
 		}
 
@@ -186,6 +185,7 @@ namespace MindFusion.FlowChartX
 			OnClick(EventArgs.Empty);
 			OnMouseClick(e);
 			bool dbl = dblClicks >= 2;
+			if (dbl) { OnDoubleClick(EventArgs.Empty); OnMouseDoubleClick(e); }
 			if (d == Drag.Expander) { ToggleExpand((Node)downObj); return; }
 			if (d == Drag.TableScroll)
 			{
@@ -255,7 +255,9 @@ namespace MindFusion.FlowChartX
 			if (target == null || (target == origin && !AllowRefLinks)) return;
 			if (!AllowLinksRepeat) foreach (Arrow x in origin.outgoing) if (x.Destination == target) return;
 			var a = new Arrow(this, origin, target);
+			// Creating asks for the new arrow, Attaching for joining it to the target node.
 			if (ArrowCreating != null) { var c = new AttachConfirmArgs(a, origin, target); ArrowCreating(this, c); if (!c.Confirm) return; }
+			if (ArrowAttaching != null) { var c = new AttachConfirmArgs(a, origin, target); ArrowAttaching(this, c); if (!c.Confirm) return; }
 			Add(a);
 			if (SelectAfterCreate) selection.Change(a);
 			ArrowCreated?.Invoke(this, new ArrowEventArgs(a));
