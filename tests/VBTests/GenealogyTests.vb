@@ -195,7 +195,7 @@ Imports Genealogy
         Dim ra As Box = fcx.Boxes(0), rb As Box = fcx.Boxes(1)
         Assert.AreEqual("Ann", ra.Text)
         Assert.AreEqual(a.BoundingRect, ra.BoundingRect)
-        Assert.AreEqual(Color.Pink, ra.FillColor)
+        Assert.AreEqual(Color.Pink.ToArgb(), ra.FillColor.ToArgb())
         Assert.IsNotNull(ra.Picture)
         Assert.IsNull(rb.Picture)
         Assert.AreEqual(1, CType(ra.Tag, Person).Id)
