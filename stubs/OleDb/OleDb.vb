@@ -371,82 +371,42 @@ Namespace Global.System.Data.OleDb
 
     Public Class OleDbDataAdapter
         Inherits DbDataAdapter
-        Implements IDbDataAdapter
-
-        Private selectCmd, insertCmd, updateCmd, deleteCmd As OleDbCommand
 
         Public Event RowUpdated As OleDbRowUpdatedEventHandler
 
         Public Shadows Property SelectCommand() As OleDbCommand
             Get
-                Return selectCmd
+                Return CType(MyBase.SelectCommand, OleDbCommand)
             End Get
             Set(ByVal value As OleDbCommand)
-                selectCmd = value
+                MyBase.SelectCommand = value
             End Set
         End Property
 
         Public Shadows Property InsertCommand() As OleDbCommand
             Get
-                Return insertCmd
+                Return CType(MyBase.InsertCommand, OleDbCommand)
             End Get
             Set(ByVal value As OleDbCommand)
-                insertCmd = value
+                MyBase.InsertCommand = value
             End Set
         End Property
 
         Public Shadows Property UpdateCommand() As OleDbCommand
             Get
-                Return updateCmd
+                Return CType(MyBase.UpdateCommand, OleDbCommand)
             End Get
             Set(ByVal value As OleDbCommand)
-                updateCmd = value
+                MyBase.UpdateCommand = value
             End Set
         End Property
 
         Public Shadows Property DeleteCommand() As OleDbCommand
             Get
-                Return deleteCmd
+                Return CType(MyBase.DeleteCommand, OleDbCommand)
             End Get
             Set(ByVal value As OleDbCommand)
-                deleteCmd = value
-            End Set
-        End Property
-
-        ' The base adapter's Fill and Update reach the commands through this interface.
-        Private Property IDbSelectCommand() As IDbCommand Implements IDbDataAdapter.SelectCommand
-            Get
-                Return selectCmd
-            End Get
-            Set(ByVal value As IDbCommand)
-                selectCmd = CType(value, OleDbCommand)
-            End Set
-        End Property
-
-        Private Property IDbInsertCommand() As IDbCommand Implements IDbDataAdapter.InsertCommand
-            Get
-                Return insertCmd
-            End Get
-            Set(ByVal value As IDbCommand)
-                insertCmd = CType(value, OleDbCommand)
-            End Set
-        End Property
-
-        Private Property IDbUpdateCommand() As IDbCommand Implements IDbDataAdapter.UpdateCommand
-            Get
-                Return updateCmd
-            End Get
-            Set(ByVal value As IDbCommand)
-                updateCmd = CType(value, OleDbCommand)
-            End Set
-        End Property
-
-        Private Property IDbDeleteCommand() As IDbCommand Implements IDbDataAdapter.DeleteCommand
-            Get
-                Return deleteCmd
-            End Get
-            Set(ByVal value As IDbCommand)
-                deleteCmd = CType(value, OleDbCommand)
+                MyBase.DeleteCommand = value
             End Set
         End Property
 
