@@ -52,6 +52,7 @@ namespace MindFusion.FlowChartX
 			return -1;
 		}
 
+		private bool CanCreateNodes { get { return Behavior != BehaviorType.Modify && Behavior != BehaviorType.CreateArrows && Behavior != BehaviorType.DoNothing; } }
 		private bool CanCreateArrows { get { return Behavior == BehaviorType.FlowChart || Behavior == BehaviorType.CreateArrows || Behavior == BehaviorType.CreateBoxesAndTables; } }
 
 		protected override void OnMouseDown(MouseEventArgs e)
@@ -76,13 +77,15 @@ namespace MindFusion.FlowChartX
 			downObj = ObjectAt(p);
 			if (downObj is Table t && t.Scrollable && (t.ScrollButton(0).Contains(p) || t.ScrollButton(1).Contains(p)))
 			{ drag = Drag.TableScroll; return; }
-			if (e.Button == MouseButtons.Left && downObj is Node n)
+			// A locked node is background for drawing new nodes on it (a click still clicks it).
+			bool onLocked = e.Button == MouseButtons.Left && downObj is Node ln && ln.Locked && CanCreateNodes;
+			if (e.Button == MouseButtons.Left && downObj is Node n && !onLocked)
 			{
 				if (n.Selected || Behavior == BehaviorType.Modify || !CanCreateArrows)
 					drag = n.Locked || (n.EnabledHandles & Handles.Move) == 0 && !n.Selected ? Drag.Click : Drag.Move;
 				else if (!n.Locked) drag = Drag.CreateArrow;
 			}
-			else if (downObj == null)
+			else if (downObj == null || onLocked)
 			{
 				bool right = e.Button == MouseButtons.Right, left = e.Button == MouseButtons.Left;
 				switch (Behavior)

@@ -178,23 +178,27 @@ namespace MindFusion.FlowChartX
 			Repaint();
 		}
 
-		/// <summary>Column widths as drawn: AutoWidth columns share what the other columns leave of the table's width.</summary>
+		/// <summary>Column widths as drawn: AutoWidth and AutoGrow columns share what the other columns leave of the
+		/// table's width; an AutoGrow column keeps at least its own Width.</summary>
 		internal float[] ColumnWidths()
 		{
 			var w = new float[columns.Count];
 			float fixedW = 0; int auto = 0;
 			for (int i = 0; i < w.Length; i++)
 			{
-				if (columns[i].ColumnStyle == ColumnStyle.AutoWidth) auto++;
+				if (Shares(columns[i])) auto++;
 				else fixedW += w[i] = columns[i].Width;
 			}
 			if (auto > 0)
 			{
 				float share = Math.Max(0, rect.Width - fixedW) / auto;
-				for (int i = 0; i < w.Length; i++) if (columns[i].ColumnStyle == ColumnStyle.AutoWidth) w[i] = share;
+				for (int i = 0; i < w.Length; i++)
+					if (Shares(columns[i])) w[i] = columns[i].ColumnStyle == ColumnStyle.AutoGrow ? Math.Max(share, columns[i].Width) : share;
 			}
 			return w;
 		}
+
+		private static bool Shares(Column c) { return c.ColumnStyle == ColumnStyle.AutoWidth || c.ColumnStyle == ColumnStyle.AutoGrow; }
 
 		/// <summary>The document rectangle of a cell (spans ignored), or empty when the row is scrolled out.</summary>
 		internal RectangleF CellRect(int column, int row)
