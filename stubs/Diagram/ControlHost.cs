@@ -12,7 +12,7 @@ namespace MindFusion.FlowChartX
 
 		internal ControlHost(FlowChart chart, Control ctl)
 		{
-			control = ctl;
+			Control = ctl;
 			Pen = (Pen)chart.BoxPen.Clone();
 			Brush = chart.BoxBrush;
 		}
@@ -27,11 +27,15 @@ namespace MindFusion.FlowChartX
 			set
 			{
 				if (control == value) return;
-				if (control != null && fc != null) fc.Controls.Remove(control);
+				if (control != null) { control.Enter -= OnEnter; if (fc != null) fc.Controls.Remove(control); }
 				control = value;
+				if (control != null) control.Enter += OnEnter;
 				Place();
 			}
 		}
+
+		/// <summary>Focus entering the hosted control (a click in it) activates the host.</summary>
+		private void OnEnter(object sender, EventArgs e) { if (fc != null && fc.ActiveObject != this) fc.Selection.Change(this); }
 
 		internal override void OnRectChanged() { Place(); }
 		internal override void OnVisibleChanged() { base.OnVisibleChanged(); Place(); }

@@ -13,7 +13,9 @@ namespace MindFusion.FlowChartX
 
 		/// <summary>The chart the object belongs to, or null before it is added.</summary>
 		public FlowChart FlowChart { get { return fc; } }
-		public object Tag { get; set; }
+		private object tag;
+		/// <summary>Repaints when set, as custom drawing may show it.</summary>
+		public object Tag { get { return tag; } set { tag = value; Repaint(); } }
 		/// <summary>Locked objects can be selected but not moved, resized or edited.</summary>
 		public bool Locked { get; set; }
 		public string ToolTip { get; set; }

@@ -212,7 +212,8 @@ namespace MindFusion.FlowChartX
 			return new RectangleF(x, y, w[column], rows[row].Height);
 		}
 
-		/// <summary>Finds the cell under a document point. Row is -1 on the caption, column -1 right of the last column.</summary>
+		/// <summary>Finds the cell under a document point (the spanning cell where spans join cells). Row is -1 on the caption,
+		/// column -1 right of the last column.</summary>
 		internal void CellAt(PointF p, out int column, out int row)
 		{
 			column = -1; row = -1;
@@ -227,6 +228,11 @@ namespace MindFusion.FlowChartX
 				y += rows[i].Height;
 			}
 			if (row < 0) column = -1;
+			// A cell covered by another one's span is reported as the spanning cell.
+			for (int r = 0; r <= row; r++)
+				for (int c = 0; c <= column; c++)
+					if ((r < row || c < column) && r + Math.Max(1, cells[r][c].RowSpan) > row && c + Math.Max(1, cells[r][c].ColumnSpan) > column)
+					{ column = c; row = r; return; }
 		}
 
 		/// <summary>The up (0) or down (1) scroll button in the caption of a scrollable table.</summary>
