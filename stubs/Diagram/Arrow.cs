@@ -85,10 +85,10 @@ namespace MindFusion.FlowChartX
 
 		internal override bool Shown { get { return Visible && Origin != null && Destination != null && Origin.Shown && Destination.Shown; } }
 
-		/// <summary>Recomputes the points from the two nodes' positions, the style and the segment count.</summary>
+		/// <summary>Recomputes the points from the two nodes' positions, the style and the segment count (around the other nodes while the chart's RouteArrows is on).</summary>
 		internal void Route()
 		{
-			if (Origin == null || Destination == null) return;
+			if (Origin == null || Destination == null || (fc != null && fc.RouteArrows && Router.Route(this))) return;
 			RectangleF ro = Origin.rect, rd = Destination.rect;
 			PointF co = Helper.Center(ro), cd = Helper.Center(rd);
 			points.Clear();
@@ -220,31 +220,33 @@ namespace MindFusion.FlowChartX
 			float dx = tip.X - from.X, dy = tip.Y - from.Y, len = (float)Math.Sqrt(dx * dx + dy * dy);
 			if (len < 1e-4f) return;
 			float s = HeadSize > 0 ? HeadSize : 5;
-			if (head == ArrowHead.SmallArrow) s *= 0.7f;
 			float ux = dx / len, uy = dy / len, nx = -uy, ny = ux;
 			Func<float, float, PointF> P = (along, side) => new PointF(tip.X - ux * along * s + nx * side * s, tip.Y - uy * along * s + ny * side * s);
-			PointF[] shape; bool fill = true, open = false; Color fillColor = Brush != null ? Brush.MainColor : HeadPen.Color;
+			// Hollow heads are filled white; solid ones with the arrow's fill, or with the head's pen colour when that fill is white.
+			Color solid = Brush == null || Brush.MainColor.A == 0 || Brush.MainColor.ToArgb() == Color.White.ToArgb() ? HeadPen.Color : Brush.MainColor;
+			PointF[] shape = null; bool open = false; Color fillColor = solid;
 			RectangleF? ellipse = null;
 			switch (head)
 			{
 				case ArrowHead.Arrow: shape = new[] { P(1, 0.4f), tip, P(1, -0.4f) }; open = true; break;
-				case ArrowHead.Triangle: case ArrowHead.InheritanceArrow:
-					shape = new[] { tip, P(1, 0.45f), P(1, -0.45f) }; fillColor = Color.White; break;
+				case ArrowHead.SmallArrow: s *= 0.6f; shape = new[] { tip, P(1, 0.35f), P(1, -0.35f) }; fillColor = HeadPen.Color; break;
+				case ArrowHead.Triangle: shape = new[] { tip, P(1, 0.45f), P(1, -0.45f) }; fillColor = Color.White; break;
+				case ArrowHead.InheritanceArrow: s *= 1.4f; shape = new[] { tip, P(1, 0.6f), P(1, -0.6f) }; fillColor = Color.White; break;
 				case ArrowHead.Diamond: case ArrowHead.DiamondFill:
 					shape = new[] { tip, P(0.7f, 0.35f), P(1.4f, 0), P(0.7f, -0.35f) };
 					if (head == ArrowHead.Diamond) fillColor = Color.White; break;
 				case ArrowHead.Circle: case ArrowHead.CircleSolid:
-					PointF c = P(0.4f, 0); ellipse = new RectangleF(c.X - 0.4f * s, c.Y - 0.4f * s, 0.8f * s, 0.8f * s); shape = null;
+					PointF c = P(0.4f, 0); ellipse = new RectangleF(c.X - 0.4f * s, c.Y - 0.4f * s, 0.8f * s, 0.8f * s);
 					if (head == ArrowHead.Circle) fillColor = Color.White; break;
-				case ArrowHead.Closed: shape = new[] { tip, P(1, 0.4f), P(1, -0.4f) }; fillColor = HeadPen.Color; break;
-				default: shape = new[] { tip, P(1, 0.35f), P(0.75f, 0), P(1, -0.35f) }; break;
+				case ArrowHead.Closed: shape = new[] { tip, P(1.1f, 0.4f), P(0.7f, 0), P(1.1f, -0.4f) }; break;
+				default: shape = new[] { tip, P(1, 0.45f), P(1, -0.45f) }; break; // TriangleSolid
 			}
 			using (var pen = HeadPen.CreateGdiPen(Bounds))
 			using (var br = new System.Drawing.SolidBrush(fillColor))
 			{
 				if (ellipse != null) { g.FillEllipse(br, ellipse.Value); g.DrawEllipse(pen, ellipse.Value); }
 				else if (open) g.DrawLines(pen, shape);
-				else { if (fill) g.FillPolygon(br, shape); g.DrawPolygon(pen, shape); }
+				else { g.FillPolygon(br, shape); g.DrawPolygon(pen, shape); }
 			}
 		}
 

@@ -275,8 +275,8 @@ namespace MindFusion.FlowChartX
 			return null;
 		}
 
-		/// <summary>Recomputes every arrow's points from its nodes.</summary>
-		public void RouteAllArrows() { foreach (Arrow a in arrows) a.Route(); Invalidate(); }
+		/// <summary>Routes every arrow around the other nodes (see Routing.cs); one with no way round goes straight.</summary>
+		public void RouteAllArrows() { foreach (Arrow a in arrows) if (!Router.Route(a)) a.Route(); Invalidate(); }
 
 		// ---- Collapsing and expanding trees ----------------------------------------------------------
 		/// <summary>Hides the nodes below collapsed nodes and shows the rest.</summary>
