@@ -16,6 +16,13 @@ namespace MindFusion.FlowChartX
 			{
 				var state = g.Save();
 				g.IntersectClip(r);
+				if ((fmt.FormatFlags & StringFormatFlags.DirectionVertical) != 0)
+				{
+					// Mono's GDI+ places vertical text outside its rectangle: the text is drawn turned a quarter instead.
+					g.TranslateTransform(r.Right, r.Top); g.RotateTransform(90);
+					r = new RectangleF(0, 0, r.Height, r.Width);
+					fmt = (StringFormat)fmt.Clone(); fmt.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+				}
 				using (var br = new System.Drawing.SolidBrush(color)) g.DrawString(text, font, br, r, fmt);
 				g.Restore(state);
 				return;
