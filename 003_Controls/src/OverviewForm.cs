@@ -82,5 +82,26 @@ namespace Controls
 		{
 			this.overview1.Document = doc;
 		}
+
+		/// <summary>
+		/// Redraws the overview after the document's contents were replaced (loaded or cleared).
+		/// </summary>
+		public void UpdateDocument()
+		{
+			this.overview1.Invalidate();
+		}
+
+		/// <summary>
+		/// Closing by the user only hides the window, so the owner can show it again.
+		/// </summary>
+		protected override void OnFormClosing(FormClosingEventArgs e)
+		{
+			base.OnFormClosing(e);
+			if (e.CloseReason == CloseReason.UserClosing)
+			{
+				e.Cancel = true;
+				Hide();
+			}
+		}
 	}
 }

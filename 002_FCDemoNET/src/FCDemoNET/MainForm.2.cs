@@ -89,7 +89,7 @@ namespace FCDemoNET
 				return;
 			}
 			binWriter.Write( (int)1 );
-			string tempFile = Path.GetTempFileName();
+			string tempFile = System.IO.Path.GetTempFileName();
 			image.Save( tempFile );
 			FileStream fileStream = File.OpenRead( tempFile );
 			BinaryReader binReader = new BinaryReader( fileStream );
@@ -136,18 +136,6 @@ namespace FCDemoNET
 			}
 			else
 				_propertyGrid.SelectedObject = _flowChart;
-		}
-
-		protected override void Dispose( bool disposing )
-		{
-			if( disposing )
-			{
-				if (components != null) 
-				{
-					components.Dispose();
-				}
-			}
-			base.Dispose( disposing );
 		}
 	}
 }

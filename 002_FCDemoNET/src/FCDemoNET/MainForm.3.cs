@@ -281,13 +281,6 @@ namespace FCDemoNET
 		private Button _addTableBtn;
 		private ListBox _dragList;
 
-		public MainForm()
-		{
-			// Every field below is null until this call creates it and wires its events, so no
-			// handler may run before it.
-			InitializeComponent();
-		}
-
 		#region Clean up
 
 		/// <summary>

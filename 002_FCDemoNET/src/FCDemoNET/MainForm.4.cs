@@ -704,9 +704,9 @@ namespace FCDemoNET
 			// row.
 			table.RedimTable(2, 4);
 
-			table.Columns[0].ColumnStyle = ColumnStyle.FixedWidth;
+			table.Columns[0].ColumnStyle = MindFusion.FlowChartX.ColumnStyle.FixedWidth;
 			table.Columns[1].Width = 10;
-			table.Columns[1].ColumnStyle = ColumnStyle.AutoGrow;
+			table.Columns[1].ColumnStyle = MindFusion.FlowChartX.ColumnStyle.AutoGrow;
 
 			// The left cell of row 0 covers rows 0 to 2, and the cell at row 3 covers both
 			// columns.
