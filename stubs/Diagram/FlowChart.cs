@@ -88,7 +88,7 @@ namespace MindFusion.FlowChartX
 		public Type DefaultControlType { get; set; } = typeof(Button);
 		public ShapeTemplate DefaultShape { get; set; } = ShapeTemplate.FromId("Rectangle");
 		/// <summary>Whether the diagram changed since it was created, loaded or saved.</summary>
-		public bool Dirty { get; set; }
+		public bool Dirty { get { return dirty; } set { dirty = value; if (value) undo?.Changed(); } }
 		public bool DynamicArrows { get; set; }
 		public Brush ExteriorBrush { get; set; }
 		/// <summary>The default font of new objects (not the font of the control's own child controls).</summary>
@@ -240,6 +240,7 @@ namespace MindFusion.FlowChartX
 			SetActive(null);
 			foreach (ChartObject o in new List<ChartObject>(objects)) { o.OnRemoved(); o.fc = null; o.SubordinateGroup = null; o.MasterGroup = null; }
 			objects.Clear(); boxes.Clear(); arrows.Clear(); tables.Clear(); hosts.Clear(); groups.Clear();
+			undo?.Reset();
 			Invalidate();
 		}
 
