@@ -17,10 +17,10 @@ public class FCDemoTests
 	FlowChart fc;
 	Form overview;
 	string dir;
-	readonly List<string> placed = new List<string>();
 
-	/// <summary>The demo reads its files from the folder of the running program, here the test runner's:
-	/// they are put there for the tests. Sample files not written yet are stood in for by 1.fns.</summary>
+	/// <summary>The demo reads its files from the folder of the running program, here the test runner's, so they
+	/// are copied there (and left, since other runs may use them too). Sample files not written yet are stood in
+	/// for by 1.fns, but never replace a file that is there.</summary>
 	[OneTimeSetUp]
 	public void PlaceFiles()
 	{
@@ -30,15 +30,15 @@ public class FCDemoTests
 			.Concat(Enumerable.Range(1, 32).Select(i => i + ".fns"));
 		foreach (string f in files)
 		{
-			string source = Path.Combine(from, File.Exists(Path.Combine(from, f)) ? f : "1.fns");
-			if (File.Exists(Path.Combine(to, f))) continue;
-			File.Copy(source, Path.Combine(to, f));
-			placed.Add(Path.Combine(to, f));
+			string source = Path.Combine(from, f), target = Path.Combine(to, f);
+			if (!File.Exists(source))
+			{
+				if (!File.Exists(target)) File.Copy(Path.Combine(from, "1.fns"), target);
+			}
+			else if (!File.Exists(target) || !File.ReadAllBytes(source).SequenceEqual(File.ReadAllBytes(target)))
+				File.Copy(source, target, true);
 		}
 	}
-
-	[OneTimeTearDown]
-	public void RemoveFiles() { foreach (string f in placed) File.Delete(f); }
 
 	[SetUp]
 	public void Open()

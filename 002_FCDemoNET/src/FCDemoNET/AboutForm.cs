@@ -5,13 +5,12 @@ using System.Windows.Forms;
 namespace FCDemoNET
 {
 	/// <summary>
-	/// About box: the demo, the version of the diagram library and a link to the purchase page in
-	/// the application folder.
+	/// About box of the demo, with a link to the purchase page in the application folder.
 	/// </summary>
 	public class AboutForm : System.Windows.Forms.Form
 	{
 		private System.Windows.Forms.Label _titleLabel;
-		private System.Windows.Forms.Label _versionLabel;
+		private System.Windows.Forms.Label _textLabel;
 		private System.Windows.Forms.LinkLabel _purchaseLink;
 		private System.Windows.Forms.Button _okBtn;
 
@@ -22,8 +21,6 @@ namespace FCDemoNET
 			InitializeComponent();
 
 			_appPath = appPath;
-			System.Reflection.AssemblyName library = typeof(MindFusion.FlowChartX.FlowChart).Assembly.GetName();
-			_versionLabel.Text = "Diagram library version " + library.Version.ToString();
 		}
 
 		#region Windows Form Designer generated code
@@ -34,7 +31,7 @@ namespace FCDemoNET
 		private void InitializeComponent()
 		{
 			this._titleLabel = new System.Windows.Forms.Label();
-			this._versionLabel = new System.Windows.Forms.Label();
+			this._textLabel = new System.Windows.Forms.Label();
 			this._purchaseLink = new System.Windows.Forms.LinkLabel();
 			this._okBtn = new System.Windows.Forms.Button();
 			this.SuspendLayout();
@@ -48,12 +45,13 @@ namespace FCDemoNET
 			this._titleLabel.TabIndex = 0;
 			this._titleLabel.Text = "Diagram demo";
 			// 
-			// _versionLabel
+			// _textLabel
 			// 
-			this._versionLabel.Location = new System.Drawing.Point(12, 44);
-			this._versionLabel.Name = "_versionLabel";
-			this._versionLabel.Size = new System.Drawing.Size(296, 16);
-			this._versionLabel.TabIndex = 1;
+			this._textLabel.Location = new System.Drawing.Point(12, 44);
+			this._textLabel.Name = "_textLabel";
+			this._textLabel.Size = new System.Drawing.Size(296, 16);
+			this._textLabel.TabIndex = 1;
+			this._textLabel.Text = "The samples of the diagram control, step by step.";
 			// 
 			// _purchaseLink
 			// 
@@ -80,7 +78,7 @@ namespace FCDemoNET
 			this.CancelButton = this._okBtn;
 			this.ClientSize = new System.Drawing.Size(320, 130);
 			this.Controls.Add(this._titleLabel);
-			this.Controls.Add(this._versionLabel);
+			this.Controls.Add(this._textLabel);
 			this.Controls.Add(this._purchaseLink);
 			this.Controls.Add(this._okBtn);
 			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
@@ -96,7 +94,15 @@ namespace FCDemoNET
 
 		private void OnPurchaseLink(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)
 		{
-			System.Diagnostics.Process.Start(_appPath + "Purchase.htm");
+			// Opening a document needs a program registered to open it; without one the path is shown.
+			try
+			{
+				System.Diagnostics.Process.Start(_appPath + "Purchase.htm");
+			}
+			catch (System.ComponentModel.Win32Exception)
+			{
+				MessageBox.Show(this, "Open " + _appPath + "Purchase.htm in a web browser.", "Purchase");
+			}
 		}
 	}
 }
