@@ -60,6 +60,9 @@ namespace FCDemoNET
 				}
 				g.DrawImage(_tImage, rect);
 				g.DrawRectangle(_pen, rect.X, rect.Y, rect.Width, rect.Height);
+				// The text goes over the texture.
+				using (System.Drawing.SolidBrush text = new System.Drawing.SolidBrush(e.Box.TextColor))
+					g.DrawString(e.Box.Text, e.Box.Font, text, rect, e.Box.TextFormat);
 			}
 		}
 
@@ -111,7 +114,10 @@ namespace FCDemoNET
 			}
 			else if (step == Step.Misc && theTab == 4)
 			{
-				// Owner-drawn objects: the arrow is stroked with the texture pen.
+				// Owner-drawn objects: the arrow is stroked with the texture pen over its shadow.
+				g.TranslateTransform(1, 1);
+				g.DrawLines(_shadowPen, points);
+				g.TranslateTransform(-1, -1);
 				g.DrawLines(_pen, points);
 			}
 		}
