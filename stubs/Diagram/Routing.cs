@@ -18,6 +18,10 @@ namespace MindFusion.FlowChartX
 			if (fc == null || org == null || dst == null || org == dst || a.Style == ArrowStyle.Bezier) return false;
 			float margin = 10 / fc.UnitPixels, bend = 20 / fc.UnitPixels;
 			PointF start = Helper.Center(org.rect), end = Helper.Center(dst.rect);
+			// The nodes near the two ends are in the way; too many of them leave the arrow as it is.
+			RectangleF area = RectangleF.Union(org.rect, dst.rect);
+			float grow = Math.Max(area.Width, area.Height) / 2 + 4 * margin;
+			area.Inflate(grow, grow);
 			var obstacles = new List<RectangleF>();
 			foreach (ChartObject o in fc.Objects)
 			{
@@ -25,8 +29,9 @@ namespace MindFusion.FlowChartX
 				if (n == null || n == org || n == dst || !n.Shown) continue;
 				RectangleF r = n.rect;
 				r.Inflate(margin, margin);
-				if (!r.Contains(start) && !r.Contains(end)) obstacles.Add(r);
+				if (r.IntersectsWith(area) && !r.Contains(start) && !r.Contains(end)) obstacles.Add(r);
 			}
+			if (obstacles.Count > 200) return false;
 			List<PointF> pts = Search(start, end, obstacles, bend);
 			if (pts == null) return false;
 
@@ -48,6 +53,18 @@ namespace MindFusion.FlowChartX
 			return true;
 		}
 
+		/// <summary>The sorted grid lines: the sides, the two ends, and halfway between neighbours.</summary>
+		private static float[] Lines(HashSet<float> sides, float a, float b)
+		{
+			var lines = new SortedSet<float>(sides) { a, b };
+			var all = new SortedSet<float>(lines);
+			float? last = null;
+			foreach (float v in lines) { if (last != null) all.Add((last.Value + v) / 2); last = v; }
+			float[] result = new float[all.Count];
+			all.CopyTo(result);
+			return result;
+		}
+
 		private static bool Inside(RectangleF r, PointF p) { return p.X >= r.Left && p.X <= r.Right && p.Y >= r.Top && p.Y <= r.Bottom; }
 
 		/// <summary>Where the axis-parallel segment a-b crosses the rectangle's border (entering when 'enter').</summary>
@@ -58,15 +75,14 @@ namespace MindFusion.FlowChartX
 			return new PointF(a.X, (b.Y > a.Y) == enter ? r.Top : r.Bottom);
 		}
 
-		/// <summary>The cheapest path (length plus a cost per bend) on the grid of lines through the ends and along
-		/// the obstacles' sides; its corner points, or null.</summary>
+		/// <summary>The cheapest path (length plus a cost per bend) on the grid of lines through the ends, along the
+		/// obstacles' sides and halfway between; its corner points, or null. Lines halfway cost less, which keeps arrows
+		/// in the middle of the gaps.</summary>
 		private static List<PointF> Search(PointF start, PointF end, List<RectangleF> obstacles, float bendCost)
 		{
-			var xs = new SortedSet<float> { start.X, end.X };
-			var ys = new SortedSet<float> { start.Y, end.Y };
-			foreach (RectangleF r in obstacles) { xs.Add(r.Left); xs.Add(r.Right); ys.Add(r.Top); ys.Add(r.Bottom); }
-			float[] x = new float[xs.Count], y = new float[ys.Count];
-			xs.CopyTo(x); ys.CopyTo(y);
+			var sideX = new HashSet<float>(); var sideY = new HashSet<float>();
+			foreach (RectangleF r in obstacles) { sideX.Add(r.Left); sideX.Add(r.Right); sideY.Add(r.Top); sideY.Add(r.Bottom); }
+			float[] x = Lines(sideX, start.X, end.X), y = Lines(sideY, start.Y, end.Y);
 			int nx = x.Length, ny = y.Length;
 			// Blocked steps: a step lies on a grid line between neighbouring lines, so it is inside an obstacle or clear of it.
 			var hBlocked = new bool[nx * ny]; var vBlocked = new bool[nx * ny];
@@ -109,7 +125,8 @@ namespace MindFusion.FlowChartX
 					int q = qy * nx + qx;
 					if (pointBlocked[q]) continue;
 					if (d < 2 ? hBlocked[py * nx + Math.Min(px, qx)] : vBlocked[Math.Min(py, qy) * nx + px]) continue;
-					float c = top.Item1 + Math.Abs(x[qx] - x[px]) + Math.Abs(y[qy] - y[py]) + (dir != 4 && dir != d ? bendCost : 0);
+					float c = top.Item1 + (Math.Abs(x[qx] - x[px]) + Math.Abs(y[qy] - y[py])) * (d < 2 && sideY.Contains(y[py]) || d >= 2 && sideX.Contains(x[px]) ? 1.1f : 1) +
+						(dir != 4 && dir != d ? bendCost : 0);
 					int qs = q * 5 + d;
 					if (c >= cost[qs]) continue;
 					if (cost[qs] != float.MaxValue) open.Remove(Tuple.Create(cost[qs], qs));
