@@ -21,6 +21,7 @@ namespace MindFusion.FlowChartX
 		private RectangleF origRect;
 		private Dictionary<Node, RectangleF> moving;
 		private ToolTip toolTip;
+		private string shownTip;
 		private TextBox editBox;
 		private ChartObject edited;
 
@@ -280,6 +281,13 @@ namespace MindFusion.FlowChartX
 			}
 		}
 
+		protected override void OnMouseLeave(EventArgs e)
+		{
+			base.OnMouseLeave(e);
+			if (toolTip != null) toolTip.Hide(this);
+			shownTip = null;
+		}
+
 		private void UpdateHover(PointF p)
 		{
 			Cursor c = CurPointer;
@@ -297,7 +305,13 @@ namespace MindFusion.FlowChartX
 			{
 				string tip = over == null ? null : over.ToolTip;
 				if (toolTip == null && tip != null) toolTip = new ToolTip();
-				if (toolTip != null && toolTip.GetToolTip(this) != (tip ?? "")) toolTip.SetToolTip(this, tip);
+				if (toolTip != null && tip != shownTip)
+				{
+					// Mono's ToolTip shows a text given while the mouse is inside the control only once the mouse comes back in, so the tip is shown here.
+					shownTip = tip;
+					toolTip.Hide(this);
+					if (!string.IsNullOrEmpty(tip)) { Point m = DocToClient(p); toolTip.Show(tip, this, m.X + 12, m.Y + 20, 5000); }
+				}
 			}
 		}
 
