@@ -159,34 +159,39 @@ namespace MindFusion.FlowChartX.LayoutSystem
 
 		private static void Shift(T t, float d) { t.Pos += d; foreach (T k in t.Kids) Shift(k, d); }
 
-		/// <summary>Radial: the root in the middle, each level on a ring, each subtree in a wedge as wide as its share of leaves.</summary>
+		/// <summary>Radial: the root in the middle, each level on a ring, each subtree in a wedge as wide as its share of leaves.
+		/// A ring is far enough out for the narrowest wedge on it to hold its node.</summary>
 		private void Radial(T root, float gap)
 		{
 			var all = new List<T>();
 			Collect(root, all);
-			float size = 0; var perLevel = new Dictionary<int, int>();
-			foreach (T t in all) { size = Math.Max(size, Math.Max(t.B, t.D)); perLevel[t.Level] = perLevel.ContainsKey(t.Level) ? perLevel[t.Level] + 1 : 1; }
+			float size = 0;
+			foreach (T t in all) size = Math.Max(size, Math.Max(t.B, t.D));
+			var wedge = new Dictionary<T, double>();
+			Wedge(root, 0, 2 * Math.PI, wedge);
 			var radius = new List<float> { 0 };
-			for (int l = 1; perLevel.ContainsKey(l); l++)
+			foreach (T t in all)
 			{
-				float need = perLevel[l] * (size + NodeDistance) / (float)(2 * Math.PI);
-				radius.Add(Math.Max(radius[l - 1] + size + gap, need));
+				while (radius.Count <= t.Level) radius.Add(radius[radius.Count - 1] + size + gap);
+				if (t.Level > 0) radius[t.Level] = Math.Max(radius[t.Level], (float)((size + NodeDistance) / (2 * Math.Sin(Math.Min(wedge[t], Math.PI) / 2))));
 			}
-			Wedge(root, 0, 2 * Math.PI, radius);
+			for (int l = 1; l < radius.Count; l++) radius[l] = Math.Max(radius[l], radius[l - 1] + size + gap);
+			foreach (T t in all) t.C = new PointF(radius[t.Level] * t.C.X, radius[t.Level] * t.C.Y);
 		}
 
 		private static void Collect(T t, List<T> all) { all.Add(t); foreach (T k in t.Kids) Collect(k, all); }
 
-		private static void Wedge(T t, double a0, double a1, List<float> radius)
+		/// <summary>Gives each node the unit direction of its wedge's middle, and records the wedge's angle.</summary>
+		private static void Wedge(T t, double a0, double a1, Dictionary<T, double> wedge)
 		{
 			double a = (a0 + a1) / 2;
-			float r = radius[t.Level];
-			t.C = new PointF((float)(r * Math.Cos(a)), (float)(r * Math.Sin(a)));
+			wedge[t] = a1 - a0;
+			t.C = new PointF((float)Math.Cos(a), (float)Math.Sin(a));
 			double cur = a0;
 			foreach (T k in t.Kids)
 			{
 				double w = (a1 - a0) * k.Leaves / t.Leaves;
-				Wedge(k, cur, cur + w, radius);
+				Wedge(k, cur, cur + w, wedge);
 				cur += w;
 			}
 		}
@@ -200,8 +205,8 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			else
 			{
 				float lv = 0;
+				// Nodes line up at the side of their band that faces the root, so perpendicular arrows bend in free space.
 				for (int i = 0; i < t.Level; i++) lv += depth[i] + gap;
-				lv += (depth[t.Level] - t.D) / 2;
 				float b0 = t.Pos - t.B / 2;
 				switch (Direction)
 				{
@@ -229,11 +234,40 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			switch (ArrowStyle)
 			{
 				case TreeLayoutArrowType.Straight: a.CascadeOrientation = o; a.SegmentCount = 1; a.Style = MindFusion.FlowChartX.ArrowStyle.Polyline; break;
-				case TreeLayoutArrowType.Cascading2: a.CascadeOrientation = o; a.SegmentCount = 2; a.Style = MindFusion.FlowChartX.ArrowStyle.Cascading; break;
+				case TreeLayoutArrowType.Cascading2:
+					a.CascadeOrientation = o; a.SegmentCount = 2; a.Style = MindFusion.FlowChartX.ArrowStyle.Cascading;
+					if (Type != TreeLayoutType.Branch) Perpendicular2(a);
+					break;
 				case TreeLayoutArrowType.Cascading3: a.CascadeOrientation = o; a.SegmentCount = 3; a.Style = MindFusion.FlowChartX.ArrowStyle.Cascading; break;
 				case TreeLayoutArrowType.Rounded: a.CascadeOrientation = o; a.SegmentCount = 1; a.Style = MindFusion.FlowChartX.ArrowStyle.Bezier; break;
 				default: a.Route(); break;
 			}
+		}
+
+		/// <summary>Two segments that keep clear of other nodes: straight along the levels where parent and child overlap
+		/// across them, otherwise out of the parent's side across to the child, then into the child's near side.</summary>
+		private void Perpendicular2(Arrow a)
+		{
+			bool v = Vertical;
+			// Worked out as if the tree grew downwards: x across the levels, y along them.
+			Func<RectangleF, RectangleF> flip = r => v ? r : new RectangleF(r.Y, r.X, r.Height, r.Width);
+			RectangleF p = flip(a.Origin.BoundingRect), c = flip(a.Destination.BoundingRect);
+			bool down = c.Top >= p.Bottom || c.Top > p.Top;
+			float pc = p.X + p.Width / 2, cc = c.X + c.Width / 2, py = p.Y + p.Height / 2;
+			float lo = Math.Max(p.Left, c.Left), hi = Math.Min(p.Right, c.Right);
+			var pts = new PointF[3];
+			if (lo <= hi)
+			{
+				float x = (lo + hi) / 2, y0 = down ? p.Bottom : p.Top, y1 = down ? c.Top : c.Bottom;
+				pts[0] = new PointF(x, y0); pts[1] = new PointF(x, (y0 + y1) / 2); pts[2] = new PointF(x, y1);
+			}
+			else
+			{
+				pts[0] = new PointF(cc > pc ? p.Right : p.Left, py); pts[1] = new PointF(cc, py); pts[2] = new PointF(cc, down ? c.Top : c.Bottom);
+			}
+			a.ControlPoints.Clear();
+			foreach (PointF q in pts) a.ControlPoints.Add(v ? q : new PointF(q.Y, q.X));
+			a.UpdateFromPoints();
 		}
 	}
 }
