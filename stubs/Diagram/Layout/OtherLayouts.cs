@@ -106,7 +106,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 					for (int j = i + 1; j < n; j++)
 					{
 						double dx = x[i] - x[j], dy = y[i] - y[j], d = Math.Max(Math.Sqrt(dx * dx + dy * dy), 0.01);
-						double k = NodeDistance + rad[i] + rad[j], apart = cluster[i] != cluster[j] ? 3 : 1;
+						double k = NodeDistance + rad[i] + rad[j], apart = cluster[i] != cluster[j] ? 2 : 1;
 						if (d > 3 * k * apart) continue;
 						double f = RepulsionFactor * apart * k * k / d / d;
 						fx[i] += dx * f; fy[i] += dy * f; fx[j] -= dx * f; fy[j] -= dy * f;
@@ -185,7 +185,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			{
 				int c = cluster[i];
 				double dx = x[i] - cx[c] / cn[c], dy = y[i] - cy[c] / cn[c], d = Math.Sqrt(dx * dx + dy * dy);
-				fx[i] -= 0.3 * dx * d / avg; fy[i] -= 0.3 * dy * d / avg;
+				fx[i] -= 0.1 * dx * d / avg; fy[i] -= 0.1 * dy * d / avg;
 			}
 		}
 
@@ -516,7 +516,8 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			}
 			for (int q = 0; q < n; q++) { cellOf[queue[q]] = near[q]; nodeAt[near[q]] = queue[q]; }
 
-			// Improve: move a node to a random cell (or swap with its occupant) when the arrows get shorter, sometimes even when not.
+			// Improve: move a random node to the cell (empty, or swapped with its node) that shortens its arrows most;
+			// early on, now and then to a random cell even when that lengthens them.
 			var rnd = new Random(n);
 			int cost = 0;
 			for (int i = 0; i < n; i++) cost += Cost(g, i, cellOf, side);
@@ -525,19 +526,26 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			int every = Math.Max(1, Iterations / 100);
 			for (int it = 0; it < Iterations; it++)
 			{
-				int u = rnd.Next(n), c = rnd.Next(cells), v = nodeAt[c], cu = cellOf[u];
-				if (u != root && v != root && c != cu)
+				int u = rnd.Next(n), cu = cellOf[u], pick = -1, pickDelta = int.MaxValue;
+				double temp = 2.0 * (1 - (double)it / Iterations);
+				for (int c = 0; c < cells && u != root; c++)
 				{
-					int before = Cost(g, u, cellOf, side) + (v >= 0 ? Cost(g, v, cellOf, side) : 0);
-					Move(u, v, cu, c, cellOf, nodeAt);
-					int delta = Cost(g, u, cellOf, side) + (v >= 0 ? Cost(g, v, cellOf, side) : 0) - before;
-					double temp = 2.0 * (1 - (double)it / Iterations);
-					if (delta <= 0 || rnd.NextDouble() < Math.Exp(-delta / Math.Max(temp, 1e-9)))
-					{
-						cost += delta;
-						if (cost < bestCost) { bestCost = cost; best = (int[])cellOf.Clone(); }
-					}
-					else Move(u, v, c, cu, cellOf, nodeAt);
+					int v = nodeAt[c];
+					if (v == root || c == cu) continue;
+					int delta = Delta(g, u, v, cu, c, cellOf, nodeAt, side);
+					if (delta < pickDelta || (delta == pickDelta && rnd.Next(2) == 0)) { pick = c; pickDelta = delta; }
+				}
+				if (pick >= 0 && pickDelta > 0 && rnd.NextDouble() >= Math.Exp(-pickDelta / Math.Max(temp, 1e-9)))
+				{
+					pick = rnd.Next(cells);
+					pickDelta = nodeAt[pick] == root || pick == cu ? 0 : Delta(g, u, nodeAt[pick], cu, pick, cellOf, nodeAt, side);
+					if (pickDelta > 0 && rnd.NextDouble() >= Math.Exp(-pickDelta / Math.Max(temp, 1e-9))) pick = -1;
+				}
+				if (pick >= 0 && nodeAt[pick] != root && pick != cu)
+				{
+					Move(u, nodeAt[pick], cu, pick, cellOf, nodeAt);
+					cost += pickDelta;
+					if (cost < bestCost) { bestCost = cost; best = (int[])cellOf.Clone(); }
 				}
 				if ((it + 1) % every == 0 || it + 1 == Iterations) Progress?.Invoke(it + 1, Iterations);
 			}
@@ -569,6 +577,16 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			int c = 0;
 			foreach (int j in g.Adj[i]) c += Dist(cellOf[i], cellOf[j], side);
 			return c;
+		}
+
+		/// <summary>How much longer the arrows get when u moves from cell cu to cell c (and v, if there, to cu).</summary>
+		private static int Delta(LayoutGraph g, int u, int v, int cu, int c, int[] cellOf, int[] nodeAt, int side)
+		{
+			int before = Cost(g, u, cellOf, side) + (v >= 0 ? Cost(g, v, cellOf, side) : 0);
+			Move(u, v, cu, c, cellOf, nodeAt);
+			int after = Cost(g, u, cellOf, side) + (v >= 0 ? Cost(g, v, cellOf, side) : 0);
+			Move(u, v, c, cu, cellOf, nodeAt);
+			return after - before;
 		}
 
 		private static void Move(int u, int v, int from, int to, int[] cellOf, int[] nodeAt)
