@@ -747,7 +747,7 @@ namespace FCDemoNET
 			_flowChart.ClearAll();
 			try
 			{
-				EnumDirectoryInfo(new DirectoryInfo(@"c:\"), null, depth);
+				EnumDirectoryInfo(new DirectoryInfo(@"/"), null, depth);
 			}
 			catch
 			{

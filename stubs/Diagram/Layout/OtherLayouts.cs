@@ -44,6 +44,30 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			}
 		}
 
+		/// <summary>Places in a row, in order: as near the wanted places as the least gaps (offsets from the first) allow,
+		/// by least squares, pooling neighbours that would collide.</summary>
+		public static double[] Spread(double[] want, double[] off)
+		{
+			int m = want.Length;
+			var blockSum = new List<double>(); var blockCount = new List<int>();
+			for (int r = 0; r < m; r++)
+			{
+				blockSum.Add(want[r] - off[r]); blockCount.Add(1);
+				while (blockSum.Count > 1)
+				{
+					int t = blockSum.Count - 1;
+					if (blockSum[t - 1] / blockCount[t - 1] <= blockSum[t] / blockCount[t]) break;
+					blockSum[t - 1] += blockSum[t]; blockCount[t - 1] += blockCount[t];
+					blockSum.RemoveAt(t); blockCount.RemoveAt(t);
+				}
+			}
+			var x = new double[m];
+			int idx = 0;
+			for (int b = 0; b < blockSum.Count; b++)
+				for (int c = 0; c < blockCount[b]; c++, idx++) x[idx] = blockSum[b] / blockCount[b] + off[idx];
+			return x;
+		}
+
 		/// <summary>The top-left corner of the nodes' bounds for the given centres.</summary>
 		public PointF TopLeft(double[] x, double[] y)
 		{
@@ -419,7 +443,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			return count;
 		}
 
-		/// <summary>Places a row as near its wanted places as the order and spacing allow (least squares, pooling neighbours that collide).</summary>
+		/// <summary>Places a row as near its wanted places as the order and spacing allow.</summary>
 		private void Fit(List<int> row, double[] want, double[] size, double[] at)
 		{
 			int m = row.Count;
@@ -430,21 +454,8 @@ namespace MindFusion.FlowChartX.LayoutSystem
 				bool dummy = size[a] == 0 || size[b] == 0;
 				off[r] = off[r - 1] + (size[a] + size[b]) / 2 + (dummy ? NodeDistance / 2 : NodeDistance);
 			}
-			var blockSum = new List<double>(); var blockCount = new List<int>();
-			for (int r = 0; r < m; r++)
-			{
-				blockSum.Add(want[r] - off[r]); blockCount.Add(1);
-				while (blockSum.Count > 1)
-				{
-					int t = blockSum.Count - 1;
-					if (blockSum[t - 1] / blockCount[t - 1] <= blockSum[t] / blockCount[t]) break;
-					blockSum[t - 1] += blockSum[t]; blockCount[t - 1] += blockCount[t];
-					blockSum.RemoveAt(t); blockCount.RemoveAt(t);
-				}
-			}
-			int idx = 0;
-			for (int b = 0; b < blockSum.Count; b++)
-				for (int c = 0; c < blockCount[b]; c++, idx++) at[row[idx]] = blockSum[b] / blockCount[b] + off[idx];
+			double[] x = LayoutGraph.Spread(want, off);
+			for (int r = 0; r < m; r++) at[row[r]] = x[r];
 		}
 
 		/// <summary>Gives an arrow its points: out of the origin towards the next layer, through its dummies, into the destination.</summary>

@@ -159,39 +159,63 @@ namespace MindFusion.FlowChartX.LayoutSystem
 
 		private static void Shift(T t, float d) { t.Pos += d; foreach (T k in t.Kids) Shift(k, d); }
 
-		/// <summary>Radial: the root in the middle, each level on a ring, each subtree in a wedge as wide as its share of leaves.
-		/// A ring is far enough out for the narrowest wedge on it to hold its node.</summary>
+		/// <summary>Radial: the root in the middle, each level on a ring, each node towards the middle of a wedge as wide as its
+		/// share of leaves. A ring is far enough out to hold its nodes, which move apart along it where they would touch.</summary>
 		private void Radial(T root, float gap)
 		{
 			var all = new List<T>();
 			Collect(root, all);
 			float size = 0;
 			foreach (T t in all) size = Math.Max(size, Math.Max(t.B, t.D));
-			var wedge = new Dictionary<T, double>();
-			Wedge(root, 0, 2 * Math.PI, wedge);
-			var radius = new List<float> { 0 };
-			foreach (T t in all)
+			double need = size + NodeDistance, r = 0;
+			var angle = new Dictionary<T, double>();
+			Wedge(root, 0, 2 * Math.PI, angle);
+			root.C = PointF.Empty;
+			for (int l = 1; ; l++)
 			{
-				while (radius.Count <= t.Level) radius.Add(radius[radius.Count - 1] + size + gap);
-				if (t.Level > 0) radius[t.Level] = Math.Max(radius[t.Level], (float)((size + NodeDistance) / (2 * Math.Sin(Math.Min(wedge[t], Math.PI) / 2))));
+				var ring = all.FindAll(t => t.Level == l);
+				if (ring.Count == 0) break;
+				ring.Sort((p, q) => angle[p].CompareTo(angle[q]));
+				var want = new double[ring.Count];
+				// Unrolled from the widest gap between wanted angles, so the ring is cut where there is room.
+				int cut = 0; double widest = -1;
+				for (int i = 0; i < ring.Count; i++)
+				{
+					double gapAngle = angle[ring[i]] - (i > 0 ? angle[ring[i - 1]] : angle[ring[ring.Count - 1]] - 2 * Math.PI);
+					if (gapAngle > widest) { widest = gapAngle; cut = i; }
+				}
+				for (int i = 0; i < ring.Count; i++)
+				{
+					int k = (cut + i) % ring.Count;
+					want[i] = angle[ring[k]] + (k < cut ? 2 * Math.PI : 0);
+				}
+				r = Math.Max(r + size + gap, ring.Count * need / (2 * Math.PI));
+				double[] at;
+				while (true)
+				{
+					double step = need >= 2 * r ? Math.PI : 2 * Math.Asin(need / (2 * r));
+					var off = new double[ring.Count];
+					for (int i = 1; i < ring.Count; i++) off[i] = off[i - 1] + step;
+					at = LayoutGraph.Spread(want, off);
+					if (ring.Count == 1 || at[ring.Count - 1] - at[0] <= 2 * Math.PI - step + 1e-9) break;
+					r *= 1.1;
+				}
+				for (int i = 0; i < ring.Count; i++)
+					ring[(cut + i) % ring.Count].C = new PointF((float)(r * Math.Cos(at[i])), (float)(r * Math.Sin(at[i])));
 			}
-			for (int l = 1; l < radius.Count; l++) radius[l] = Math.Max(radius[l], radius[l - 1] + size + gap);
-			foreach (T t in all) t.C = new PointF(radius[t.Level] * t.C.X, radius[t.Level] * t.C.Y);
 		}
 
 		private static void Collect(T t, List<T> all) { all.Add(t); foreach (T k in t.Kids) Collect(k, all); }
 
-		/// <summary>Gives each node the unit direction of its wedge's middle, and records the wedge's angle.</summary>
-		private static void Wedge(T t, double a0, double a1, Dictionary<T, double> wedge)
+		/// <summary>Records the middle angle of each node's wedge.</summary>
+		private static void Wedge(T t, double a0, double a1, Dictionary<T, double> angle)
 		{
-			double a = (a0 + a1) / 2;
-			wedge[t] = a1 - a0;
-			t.C = new PointF((float)Math.Cos(a), (float)Math.Sin(a));
+			angle[t] = (a0 + a1) / 2;
 			double cur = a0;
 			foreach (T k in t.Kids)
 			{
 				double w = (a1 - a0) * k.Leaves / t.Leaves;
-				Wedge(k, cur, cur + w, wedge);
+				Wedge(k, cur, cur + w, angle);
 				cur += w;
 			}
 		}
