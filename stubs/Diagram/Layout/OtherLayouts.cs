@@ -131,7 +131,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 					{
 						double dx = x[i] - x[j], dy = y[i] - y[j], d = Math.Max(Math.Sqrt(dx * dx + dy * dy), 0.01);
 						double k = NodeDistance + rad[i] + rad[j], apart = cluster[i] != cluster[j] ? 2 : 1;
-						if (d > 3 * k * apart) continue;
+						if (d > 3 * k) continue;
 						double f = RepulsionFactor * apart * k * k / d / d;
 						fx[i] += dx * f; fy[i] += dy * f; fx[j] -= dx * f; fy[j] -= dy * f;
 					}
@@ -139,7 +139,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 				{
 					int i = e[0], j = e[1];
 					double dx = x[i] - x[j], dy = y[i] - y[j], d = Math.Max(Math.Sqrt(dx * dx + dy * dy), 0.01);
-					double f = d / (NodeDistance + rad[i] + rad[j]);
+					double f = d / (NodeDistance + rad[i] + rad[j]) * (cluster[i] != cluster[j] ? 0.3 : 1);
 					fx[i] -= dx * f; fy[i] -= dy * f; fx[j] += dx * f; fy[j] += dy * f;
 				}
 				if (EnableClusters) PullToCentres(cluster, x, y, fx, fy, avg);
@@ -209,7 +209,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			{
 				int c = cluster[i];
 				double dx = x[i] - cx[c] / cn[c], dy = y[i] - cy[c] / cn[c], d = Math.Sqrt(dx * dx + dy * dy);
-				fx[i] -= 0.1 * dx * d / avg; fy[i] -= 0.1 * dy * d / avg;
+				fx[i] -= 0.2 * dx * d / avg; fy[i] -= 0.2 * dy * d / avg;
 			}
 		}
 
