@@ -276,7 +276,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			// Worked out as if the tree grew downwards: x across the levels, y along them.
 			Func<RectangleF, RectangleF> flip = r => v ? r : new RectangleF(r.Y, r.X, r.Height, r.Width);
 			RectangleF p = flip(a.Origin.BoundingRect), c = flip(a.Destination.BoundingRect);
-			bool down = c.Top >= p.Bottom || c.Top > p.Top;
+			bool down = c.Top > p.Top;
 			float pc = p.X + p.Width / 2, cc = c.X + c.Width / 2, py = p.Y + p.Height / 2;
 			float lo = Math.Max(p.Left, c.Left), hi = Math.Min(p.Right, c.Right);
 			var pts = new PointF[3];
