@@ -1,0 +1,119 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using MindFusion.FlowChartX;
+using NUnit.Framework;
+using TreeLayoutSample;
+
+[TestFixture]
+public class TreeLayoutSampleTests
+{
+	MainForm form;
+	FlowChart fc;
+	Box root;
+
+	[SetUp]
+	public void Open()
+	{
+		form = new MainForm();
+		form.Show();
+		Application.DoEvents();
+		fc = UI.Field<FlowChart>(form, "fc");
+		root = fc.Boxes[0];
+	}
+
+	[TearDown]
+	public void Close() { form.Dispose(); }
+
+	static PointF Mid(RectangleF r) { return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2); }
+
+	Box AddChild(Box parent) { return (Box)UI.Call(form, "addChild", parent); }
+
+	/// <summary>Right-clicks a box and picks "Add child" in the menu that opens, as Mono's menu does on a click.</summary>
+	Box AddChildByMenu(Box parent)
+	{
+		ContextMenu cm = UI.Field<ContextMenu>(form, "cmNode");
+		EventHandler pick = null;
+		pick = delegate
+		{
+			cm.Popup -= pick;
+			form.BeginInvoke((MethodInvoker)delegate { UI.Call(UI.Field<object>(cm, "tracker"), "ExecFocusedItem", cm, cm.MenuItems[0]); });
+		};
+		cm.Popup += pick;
+		UI.Click(fc, Mid(parent.BoundingRect), MouseButtons.Right);
+		return (Box)fc.ActiveObject;
+	}
+
+	/// <summary>Drags data over the chart to a document point and drops it there; returns the effect DragOver allowed.</summary>
+	DragDropEffects Drop(object data, PointF doc)
+	{
+		Point s = fc.PointToScreen(fc.DocToClient(doc));
+		var e = new DragEventArgs(new DataObject(data), 0, s.X, s.Y, DragDropEffects.Move, DragDropEffects.None);
+		UI.Call(fc, "OnDragOver", e);
+		if (e.Effect != DragDropEffects.None) UI.Call(fc, "OnDragDrop", e);
+		return e.Effect;
+	}
+
+	[Test]
+	public void AddChildByMenuArrangesTheTree()
+	{
+		Box a = AddChildByMenu(root), b = AddChildByMenu(root);
+		Assert.AreSame(b, fc.Selection.Objects[0]);
+		Assert.AreEqual(new RectangleF(50, 15, 18, 10), root.BoundingRect);
+		foreach (Box c in new[] { a, b })
+		{
+			Assert.AreSame(root, c.IncomingArrows[0].Origin);
+			Assert.AreEqual(4, c.IncomingArrows[0].ControlPoints.Count);
+			Assert.AreEqual(root.BoundingRect.Bottom + 10, c.BoundingRect.Top, 0.01);
+		}
+		Assert.AreEqual(a.BoundingRect.Right + 5, b.BoundingRect.Left, 0.01);
+	}
+
+	[Test]
+	public void DroppingAPictureOnABoxAddsAChildWithIt()
+	{
+		Image img = UI.Field<PictureBox>(form, "pb2").Image;
+		Assert.AreEqual(DragDropEffects.None, Drop(img, new PointF(120, 90)));
+		Assert.AreEqual(DragDropEffects.Move, Drop(img, Mid(root.BoundingRect)));
+		Assert.AreEqual(2, fc.Boxes.Count);
+		Box child = fc.Boxes[1];
+		Assert.AreSame(root, child.IncomingArrows[0].Origin);
+		Assert.AreSame(img, child.Picture);
+		Assert.AreEqual("id: 1", child.Text);
+	}
+
+	[Test]
+	public void ADrawnBoxBecomesAChildOfTheRoot()
+	{
+		UI.Drag(fc, new PointF(100, 60), new PointF(130, 80));
+		Assert.AreEqual(2, fc.Boxes.Count);
+		Box child = fc.Boxes[1];
+		Assert.AreSame(root, child.IncomingArrows[0].Origin);
+		Assert.AreEqual(new SizeF(30, 20), child.BoundingRect.Size);
+		Assert.AreEqual("right-click me!", child.Text);
+	}
+
+	[Test]
+	public void RootStaysAndArrowsCannotBeSelectedDrawnOrMoved()
+	{
+		Box a = AddChild(root), b = AddChild(root);
+		fc.Selection.Change(root);
+		UI.Call(fc, "OnKeyDown", new KeyEventArgs(Keys.Delete));
+		Assert.AreSame(root, fc.Boxes[0]);
+		Arrow arrow = b.IncomingArrows[0];
+		PointF[] p = { arrow.ControlPoints[1], arrow.ControlPoints[2] };
+		UI.Click(fc, new PointF((p[0].X + p[1].X) / 2, (p[0].Y + p[1].Y) / 2));
+		Assert.IsFalse(arrow.Selected);
+		UI.Drag(fc, Mid(a.BoundingRect), Mid(b.BoundingRect));
+		Assert.AreEqual(2, fc.Arrows.Count);
+	}
+
+	[Test]
+	public void PrintButtonOpensThePreview()
+	{
+		Form preview = null;
+		UI.OnDialog(f => { preview = f; f.Close(); });
+		UI.Field<Button>(form, "button1").PerformClick();
+		Assert.IsInstanceOf<PrintPreviewDialog>(preview);
+	}
+}
