@@ -305,6 +305,15 @@ namespace MindFusion.FlowChartX
 			ScrollTo(scrollX, scrollY - e.Delta / 120f * ViewSize.Height / Scale / 10);
 		}
 
+		// Windows offers a dragged Bitmap under DataFormats.Bitmap too; Mono only under its type name.
+		protected override void OnDragOver(DragEventArgs e) { OfferBitmap(e.Data); base.OnDragOver(e); }
+		protected override void OnDragDrop(DragEventArgs e) { OfferBitmap(e.Data); base.OnDragDrop(e); }
+
+		private static void OfferBitmap(IDataObject d)
+		{
+			if (d != null && !d.GetDataPresent(DataFormats.Bitmap) && d.GetData(typeof(Bitmap)) is Bitmap b) d.SetData(DataFormats.Bitmap, b);
+		}
+
 		protected override void OnKeyDown(KeyEventArgs e)
 		{
 			base.OnKeyDown(e);
