@@ -83,9 +83,22 @@ namespace MindFusion.FlowChartX
 
 		internal void MainMoved(RectangleF oldRect, RectangleF newRect) { Update(); }
 
+		private bool updating;
+
+		/// <summary>An attached node moved by itself (by the user or a layout) keeps its new place relative to the main object.</summary>
+		internal void AttachedMoved(Node n)
+		{
+			Attachment a;
+			if (updating || !info.TryGetValue(n, out a)) return;
+			PointF r = RefPoint(a.Kind, a.Index);
+			a.Dx = n.rect.X - r.X; a.Dy = n.rect.Y - r.Y;
+			info[n] = a;
+		}
+
 		/// <summary>Moves every attached node to its place relative to the main object.</summary>
 		internal void Update()
 		{
+			updating = true;
 			foreach (var kv in new List<KeyValuePair<ChartObject, Attachment>>(info))
 			{
 				var n = (Node)kv.Key;
@@ -93,6 +106,7 @@ namespace MindFusion.FlowChartX
 				var nr = new RectangleF(r.X + kv.Value.Dx, r.Y + kv.Value.Dy, n.rect.Width, n.rect.Height);
 				if (nr != n.rect) n.SetRect(nr);
 			}
+			updating = false;
 		}
 	}
 

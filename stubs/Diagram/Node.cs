@@ -96,6 +96,7 @@ namespace MindFusion.FlowChartX
 			OnRectChanged();
 			UpdateArrows();
 			if (SubordinateGroup != null) SubordinateGroup.MainMoved(old, rect);
+			if (MasterGroup != null) MasterGroup.AttachedMoved(this);
 			Repaint();
 		}
 
