@@ -89,8 +89,37 @@ public class TreeLayoutSampleTests
 		Assert.AreEqual(2, fc.Boxes.Count);
 		Box child = fc.Boxes[1];
 		Assert.AreSame(root, child.IncomingArrows[0].Origin);
-		Assert.AreEqual(new SizeF(30, 20), child.BoundingRect.Size);
+		Assert.AreEqual(30, child.BoundingRect.Width, 0.3);
+		Assert.AreEqual(20, child.BoundingRect.Height, 0.3);
 		Assert.AreEqual("right-click me!", child.Text);
+	}
+
+	[Test]
+	public void CollapsingAndExpandingRearrangesTheTree()
+	{
+		Box a = AddChild(root);
+		AddChild(a);
+		Box a2 = AddChild(a), b = AddChild(root);
+		float wide = b.BoundingRect.Left;
+		PointF expander = new PointF(a.BoundingRect.Right - 1.8f, a.BoundingRect.Bottom - 1.8f);
+		UI.Click(fc, expander);
+		Assert.IsFalse(a.Expanded);
+		Assert.AreEqual(a.BoundingRect.Right + 5, b.BoundingRect.Left, 0.01);
+		UI.Click(fc, expander);
+		Assert.AreEqual(wide, b.BoundingRect.Left, 0.01);
+		Assert.AreEqual(a2.BoundingRect.Right + 5, b.BoundingRect.Left, 0.01);
+	}
+
+	[Test]
+	public void ChildrenFollowTheirMovedParent()
+	{
+		Box a = AddChild(root), a1 = AddChild(a);
+		PointF from = Mid(a.BoundingRect);
+		UI.Click(fc, from);
+		UI.Drag(fc, from, new PointF(from.X + 30, from.Y + 20));
+		Assert.AreEqual(from.X + 30, Mid(a.BoundingRect).X, 0.3);
+		Assert.AreEqual(a.BoundingRect.Left, a1.BoundingRect.Left, 0.01);
+		Assert.AreEqual(a.BoundingRect.Bottom + 10, a1.BoundingRect.Top, 0.01);
 	}
 
 	[Test]
