@@ -56,7 +56,9 @@ namespace MindFusion.FlowChartX
 				using (var br = ExteriorBrush.CreateGdiBrush(view)) g.FillRectangle(br, view);
 			RectangleF back = ExteriorBrush != null ? RectangleF.Intersect(view, docExtents) : view;
 			using (var br = BackBrush.CreateGdiBrush(docExtents)) g.FillRectangle(br, back);
+			DrawGrid(g, back);
 			DrawObjects(g, view);
+			DrawAnchors(g);
 			// Selection handles, expanders and the drag feedback.
 			float hs = PixDoc(7);
 			foreach (ChartObject o in selection.Objects)
@@ -74,9 +76,9 @@ namespace MindFusion.FlowChartX
 		}
 
 		/// <summary>Draws the shown objects in z-order, shadows first.</summary>
-		internal void DrawObjects(Graphics g, RectangleF view)
+		internal void DrawObjects(Graphics g, RectangleF view, bool shadows = true)
 		{
-			if (ShadowsStyle != ShadowsStyle.None)
+			if (shadows && ShadowsStyle != ShadowsStyle.None)
 				foreach (ChartObject o in objects)
 					if (o.Shown && !(o is Arrow) && Visible(o, view)) Draw(o, g, true);
 			foreach (ChartObject o in objects)
