@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 using MindFusion.FlowChartX;
 using NUnit.Framework;
@@ -140,9 +141,9 @@ public class TreeLayoutSampleTests
 	[Test]
 	public void PrintButtonOpensThePreview()
 	{
-		Form preview = null;
-		UI.OnDialog(f => { preview = f; f.Close(); });
+		PrintPreviewDialog preview = null;
+		UI.OnDialog(f => { preview = Application.OpenForms.OfType<PrintPreviewDialog>().Single(); preview.Close(); });
 		UI.Field<Button>(form, "button1").PerformClick();
-		Assert.IsInstanceOf<PrintPreviewDialog>(preview);
+		Assert.IsNotNull(preview);
 	}
 }
