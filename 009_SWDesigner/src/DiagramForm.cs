@@ -4,6 +4,7 @@ using System.ComponentModel;
 using System.Windows.Forms;
 
 using MindFusion.FlowChartX;
+using ColumnStyle = MindFusion.FlowChartX.ColumnStyle;
 
 namespace SWDesigner
 {
