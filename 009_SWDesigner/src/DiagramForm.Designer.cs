@@ -167,6 +167,9 @@ namespace SWDesigner
 			this._fc.Name = "_fc";
 			this._fc.Size = new System.Drawing.Size(472, 336);
 			this._fc.TabIndex = 1;
+			this._fc.TableColumnCount = 1;
+			this._fc.TableColumnWidth = 30F;
+			this._fc.TableRowCount = 0;
 			this._fc.TableClicked += new MindFusion.FlowChartX.TableMouseEvent(this._fc_TableClicked);
 			this._fc.ArrowCreated += new MindFusion.FlowChartX.ArrowEvent(this._fc_ArrowCreated);
 			this._fc.ArrowDeleted += new MindFusion.FlowChartX.ArrowEvent(this._fc_ArrowDeleted);
