@@ -1,0 +1,194 @@
+using System;
+using System.Drawing;
+using System.IO;
+using Path = System.IO.Path;
+using System.Reflection;
+using System.Windows.Forms;
+using MindFusion.FlowChartX;
+using NUnit.Framework;
+using SWDesigner;
+
+[TestFixture, Apartment(System.Threading.ApartmentState.STA)]
+public class SWDesignerTests
+{
+	string dir, cwd;
+	MainForm main;
+
+	[SetUp]
+	public void SetUp()
+	{
+		cwd = Directory.GetCurrentDirectory();
+		dir = Path.Combine(Path.GetTempPath(), "swd" + Guid.NewGuid().ToString("N"));
+		Directory.CreateDirectory(dir);
+		Directory.SetCurrentDirectory(dir);
+		main = new MainForm();
+		main.Show();
+	}
+
+	[TearDown]
+	public void TearDown()
+	{
+		main.Dispose();
+		Directory.SetCurrentDirectory(cwd);
+		Directory.Delete(dir, true);
+	}
+
+	/// <summary>Types text into a dialog's box and presses its default button.</summary>
+	static void Answer(string box, string text)
+	{
+		UI.OnDialog(f => { UI.Field<TextBox>(f, box).Text = text; ((Button)f.AcceptButton).PerformClick(); });
+	}
+
+	static void Press(string button)
+	{
+		UI.OnDialog(f => { foreach (Control c in f.Controls) if (c.Text == button) ((Button)c).PerformClick(); });
+	}
+
+	void Menu(string handler) { UI.Call(main, handler, null, EventArgs.Empty); }
+
+	Project NewProject()
+	{
+		Answer("_tbTitle", "Demo");
+		Menu("_menuNew_Click");
+		Project p = UI.Field<Project>(main, "_project");
+		// The project's folder sits beside the exe (here the test runner); keep it in the temporary folder.
+		p.Create("Demo" + Path.DirectorySeparatorChar, "Demo");
+		return p;
+	}
+
+	DiagramForm AddDiagram(string name)
+	{
+		Answer("_tbName", name);
+		Menu("_menuNewDiagram_Click");
+		return (DiagramForm)main.ActiveMdiChild;
+	}
+
+	static void Click(DiagramForm f, string button) { UI.Field<Button>(f, button).PerformClick(); }
+
+	/// <summary>Right-clicks a document point and picks a context menu item, as a user does.</summary>
+	static void RowMenu(DiagramForm f, PointF at, string item)
+	{
+		FlowChart fc = UI.Field<FlowChart>(f, "_fc");
+		ContextMenu m = UI.Field<ContextMenu>(f, "_cmenu");
+		// Mono's ContextMenu.Show runs its own loop until the menu closes, as a click beside it does.
+		EventHandler close = null;
+		close = delegate
+		{
+			m.Popup -= close;
+			fc.BeginInvoke((Action)delegate
+			{
+				object tracker = typeof(Menu).GetProperty("Tracker", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(m);
+				tracker.GetType().GetMethod("Deactivate", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(tracker, null);
+			});
+		};
+		m.Popup += close;
+		UI.Click(fc, at, MouseButtons.Right);
+		UI.Field<MenuItem>(f, item).PerformClick();
+	}
+
+	static PointF Center(Node n) { RectangleF r = n.BoundingRect; return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2); }
+
+	[Test]
+	public void NewProjectAndDiagrams()
+	{
+		Project p = NewProject();
+		DiagramForm f = AddDiagram("Main");
+		AddDiagram("Main");
+		Assert.AreEqual("Class diagram - [Main]", f.Text);
+		Assert.AreEqual(2, main.MdiChildren.Length);
+		Assert.AreEqual(new[] { "Main", "Main0" }, Array.ConvertAll(p.Diagrams, d => d.Id));
+		Assert.AreEqual(0, UI.Field<FlowChart>(f, "_fc").Objects.Count);
+	}
+
+	[Test]
+	public void EditClassDiagram()
+	{
+		NewProject();
+		DiagramForm f = AddDiagram("Main");
+		FlowChart fc = UI.Field<FlowChart>(f, "_fc");
+		Click(f, "_btnNewClass"); Click(f, "_btnNewIface"); Click(f, "_btnNewEnum"); Click(f, "_btnNotation");
+		Table cls = fc.Tables[0], ifc = fc.Tables[1];
+		Assert.IsTrue(ifc.Font.Italic && fc.Tables[2].Font.Bold && !cls.Font.Bold);
+		Box note = fc.Boxes[0];
+		ifc.BoundingRect = new RectangleF(60, 10, 30, 7);
+		fc.Tables[2].BoundingRect = new RectangleF(10, 60, 30, 7);
+		note.BoundingRect = new RectangleF(60, 60, 25, 15);
+
+		Click(f, "_btnDerive");
+		UI.Drag(fc, Center(cls), Center(ifc));
+		Assert.AreEqual(ArrowHead.InheritanceArrow, fc.Arrows[0].ArrowHead);
+		Assert.AreEqual(ArrowStyle.Cascading, fc.Arrows[0].Style);
+		Click(f, "_btnLinkNotation");
+		UI.Drag(fc, Center(cls), Center(note));
+		Arrow link = fc.Arrows[1];
+		Assert.AreEqual(ArrowHead.None, link.ArrowHead);
+		Assert.AreSame(cls.SubordinateGroup, note.MasterGroup);
+		UI.Click(fc, new PointF((link.ControlPoints[0].X + link.ControlPoints[1].X) / 2, (link.ControlPoints[0].Y + link.ControlPoints[1].Y) / 2));
+		Click(f, "_btnDelete");
+		Assert.IsNull(note.MasterGroup);
+
+		// The caption appends rows; Up, Down and Delete act on the clicked row.
+		PointF caption = new PointF(cls.BoundingRect.X + 5, cls.BoundingRect.Y + 1);
+		float h = cls.BoundingRect.Height;
+		RowMenu(f, caption, "_menuInsert");
+		RowMenu(f, caption, "_menuInsert");
+		Assert.AreEqual(2, cls.RowCount);
+		Assert.AreEqual(h + 2 * cls.RowHeight, cls.BoundingRect.Height, 0.01);
+		cls[0, 1].Text = "b";
+		PointF row1 = new PointF(cls.BoundingRect.X + 5, cls.BoundingRect.Y + cls.CaptionHeight + 1.5f * cls.RowHeight);
+		RowMenu(f, row1, "_menuUp");
+		Assert.AreEqual("b", cls[0, 0].Text);
+		Assert.AreEqual("<item>", cls[0, 1].Text);
+		RowMenu(f, row1, "_menuDelete");
+		Assert.AreEqual(1, cls.RowCount);
+		Assert.AreEqual(h + cls.RowHeight, cls.BoundingRect.Height, 0.01);
+
+		UI.Field<ComboBox>(f, "_cbZoom").SelectedIndex = 1;
+		Assert.AreEqual(25, fc.ZoomFactor);
+		UI.Field<ComboBox>(f, "_cbZoom").SelectedIndex = 3;
+		UI.Click(fc, Center(ifc));
+		Click(f, "_btnDelete");
+		Assert.AreEqual(2, fc.Tables.Count);
+		Assert.AreEqual(0, fc.Arrows.Count);
+	}
+
+	[Test]
+	public void SaveOpenRenameDelete()
+	{
+		NewProject();
+		DiagramForm f = AddDiagram("Main");
+		FlowChart fc = UI.Field<FlowChart>(f, "_fc");
+		Click(f, "_btnNewClass"); Click(f, "_btnNewIface");
+		fc.Tables[1].BoundingRect = new RectangleF(60, 10, 30, 7);
+		UI.Drag(fc, Center(fc.Tables[0]), Center(fc.Tables[1]));
+		Menu("_menuSave_Click");
+		Assert.IsTrue(File.Exists("Demo/Project.cdp") && File.Exists("Demo/Main.cdg"));
+		Menu("_menuClose_Click");
+		Assert.AreEqual(0, main.MdiChildren.Length);
+
+		UI.OnDialog(d =>
+		{
+			foreach (Control c in d.Controls)
+				if (c is ComboBox cb && cb.DropDownStyle != ComboBoxStyle.DropDownList) cb.Text = Path.GetFullPath("Demo/Project.cdp");
+			((Button)d.AcceptButton).PerformClick();
+		});
+		Menu("_menuOpen_Click");
+		TreeView tv = UI.Field<TreeView>(main, "_tvProject");
+		Assert.AreEqual("Main", tv.Nodes[0].Nodes[0].Text);
+		tv.SelectedNode = tv.Nodes[0].Nodes[0];
+		UI.Call(main, "_tvProject_KeyDown", tv, new KeyEventArgs(Keys.Enter));
+		fc = UI.Field<FlowChart>(main.ActiveMdiChild, "_fc");
+		Assert.AreEqual(2, fc.Tables.Count);
+		Assert.AreEqual(1, fc.Arrows.Count);
+
+		Answer("_tbName", "Core");
+		Menu("_cmenuRename_Click");
+		Assert.AreEqual("Class diagram - [Core]", main.ActiveMdiChild.Text);
+		Press("Yes");
+		Menu("_menuDelete_Click");
+		Assert.AreEqual(0, tv.Nodes[0].Nodes.Count + main.MdiChildren.Length);
+		Press("Yes");
+		Menu("_menuClose_Click");
+		Assert.IsFalse(File.Exists("Demo/Main.cdg"));
+	}
+}
