@@ -191,8 +191,8 @@ namespace MindFusion.FlowChartX
 			Invalidate();
 		}
 
-		/// <summary>Removes an object (and a node's arrows, and the objects attached to it) from the chart and the selection.</summary>
-		public void DeleteObject(ChartObject obj) { Remove(obj, false); }
+		/// <summary>Removes an object (and a node's arrows, and the objects attached to it) from the chart and the selection, raising *Deleted.</summary>
+		public void DeleteObject(ChartObject obj) { Remove(obj, true); }
 
 		internal void Remove(ChartObject obj, bool raise)
 		{
