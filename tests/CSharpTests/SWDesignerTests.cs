@@ -110,9 +110,9 @@ public class SWDesignerTests
 		Table cls = fc.Tables[0], ifc = fc.Tables[1];
 		Assert.IsTrue(ifc.Font.Italic && fc.Tables[2].Font.Bold && !cls.Font.Bold);
 		Box note = fc.Boxes[0];
-		ifc.BoundingRect = new RectangleF(60, 10, 30, 7);
-		fc.Tables[2].BoundingRect = new RectangleF(10, 60, 30, 7);
-		note.BoundingRect = new RectangleF(60, 60, 25, 15);
+		ifc.BoundingRect = new RectangleF(10, 40, 30, 7);
+		fc.Tables[2].BoundingRect = new RectangleF(60, 40, 30, 7);
+		note.BoundingRect = new RectangleF(60, 10, 25, 15);
 
 		Click(f, "_btnDerive");
 		UI.Drag(fc, Center(cls), Center(ifc));
