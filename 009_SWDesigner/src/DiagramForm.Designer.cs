@@ -162,6 +162,7 @@ namespace SWDesigner
 			// 
 			// _fc
 			// 
+			this._fc.ArrowBrush = new MindFusion.FlowChartX.SolidBrush("#FF000000");
 			this._fc.Dock = System.Windows.Forms.DockStyle.Fill;
 			this._fc.Location = new System.Drawing.Point(0, 30);
 			this._fc.Name = "_fc";
