@@ -2,7 +2,6 @@ using System;
 using System.Drawing;
 using System.IO;
 using Path = System.IO.Path;
-using System.Reflection;
 using System.Windows.Forms;
 using MindFusion.FlowChartX;
 using NUnit.Framework;
@@ -68,21 +67,8 @@ public class SWDesignerTests
 	/// <summary>Right-clicks a document point and picks a context menu item, as a user does.</summary>
 	static void RowMenu(DiagramForm f, PointF at, string item)
 	{
-		FlowChart fc = UI.Field<FlowChart>(f, "_fc");
-		ContextMenu m = UI.Field<ContextMenu>(f, "_cmenu");
-		// Mono's ContextMenu.Show runs its own loop until the menu closes, as a click beside it does.
-		EventHandler close = null;
-		close = delegate
-		{
-			m.Popup -= close;
-			fc.BeginInvoke((Action)delegate
-			{
-				object tracker = typeof(Menu).GetProperty("Tracker", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(m);
-				tracker.GetType().GetMethod("Deactivate", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(tracker, null);
-			});
-		};
-		m.Popup += close;
-		UI.Click(fc, at, MouseButtons.Right);
+		UI.CloseMenu(UI.Field<ContextMenu>(f, "_cmenu"));
+		UI.Click(UI.Field<FlowChart>(f, "_fc"), at, MouseButtons.Right);
 		UI.Field<MenuItem>(f, item).PerformClick();
 	}
 
@@ -166,12 +152,8 @@ public class SWDesignerTests
 		Menu("_menuClose_Click");
 		Assert.AreEqual(0, main.MdiChildren.Length);
 
-		UI.OnDialog(d =>
-		{
-			foreach (Control c in d.Controls)
-				if (c is ComboBox cb && cb.DropDownStyle != ComboBoxStyle.DropDownList) cb.Text = Path.GetFullPath("Demo/Project.cdp");
-			((Button)d.AcceptButton).PerformClick();
-		});
+		UI.Field<OpenFileDialog>(main, "_dlgOpen").FileName = Path.GetFullPath("Demo/Project.cdp");
+		UI.OnDialog(d => d.AcceptButton.PerformClick());
 		Menu("_menuOpen_Click");
 		TreeView tv = UI.Field<TreeView>(main, "_tvProject");
 		Assert.AreEqual("Main", tv.Nodes[0].Nodes[0].Text);
