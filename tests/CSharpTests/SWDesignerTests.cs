@@ -113,7 +113,7 @@ public class SWDesignerTests
 		Click(f, "_btnDelete");
 		Assert.IsNull(note.MasterGroup);
 
-		// The caption appends rows; Up, Down and Delete act on the clicked row.
+		// A right-click on the caption appends rows; Up and Delete act on the clicked row.
 		PointF caption = new PointF(cls.BoundingRect.X + 5, cls.BoundingRect.Y + 1);
 		float h = cls.BoundingRect.Height;
 		RowMenu(f, caption, "_menuInsert");
