@@ -124,7 +124,7 @@ public class TreeLayoutSampleTests
 	}
 
 	[Test]
-	public void RootStaysAndArrowsCannotBeSelectedDrawnOrMoved()
+	public void RootStaysAndArrowsCannotBeSelectedOrDrawn()
 	{
 		Box a = AddChild(root), b = AddChild(root);
 		fc.Selection.Change(root);
