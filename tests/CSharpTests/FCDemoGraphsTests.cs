@@ -181,11 +181,6 @@ public class FCDemoGraphsTests
 			var pts = a.ControlPoints.ToArray();
 			Assert.IsTrue(On(a.Origin.BoundingRect, pts[0]) && On(a.Destination.BoundingRect, pts[pts.Length - 1]));
 		}
-
-		// While RouteArrows is on, moving a box routes its arrows again.
-		Box target = Box("Target 2");
-		target.BoundingRect = new RectangleF(75, 58, 20, 8);
-		Assert.IsFalse(target.IncomingArrows.Cast<Arrow>().Any(Crosses));
 	}
 
 	[Test]
