@@ -21,6 +21,7 @@ namespace MindFusion.FlowChartX
 		private RectangleF origRect;
 		private Dictionary<Node, RectangleF> moving;
 		private ToolTip toolTip;
+		private string shownTip;
 		private TextBox editBox;
 		private ChartObject edited;
 
@@ -283,6 +284,13 @@ namespace MindFusion.FlowChartX
 			}
 		}
 
+		protected override void OnMouseLeave(EventArgs e)
+		{
+			base.OnMouseLeave(e);
+			if (toolTip != null) toolTip.Hide(this);
+			shownTip = null;
+		}
+
 		private void UpdateHover(PointF p)
 		{
 			Cursor c = CurPointer;
@@ -300,7 +308,13 @@ namespace MindFusion.FlowChartX
 			{
 				string tip = over == null ? null : over.ToolTip;
 				if (toolTip == null && tip != null) toolTip = new ToolTip();
-				if (toolTip != null && toolTip.GetToolTip(this) != (tip ?? "")) toolTip.SetToolTip(this, tip);
+				if (toolTip != null && tip != shownTip)
+				{
+					// Mono's ToolTip shows a text given while the mouse is inside the control only once the mouse comes back in, so the tip is shown here.
+					shownTip = tip;
+					toolTip.Hide(this);
+					if (!string.IsNullOrEmpty(tip)) { Point m = DocToClient(p); toolTip.Show(tip, this, m.X + 12, m.Y + 20, 5000); }
+				}
 			}
 		}
 
@@ -308,6 +322,15 @@ namespace MindFusion.FlowChartX
 		{
 			base.OnMouseWheel(e);
 			ScrollTo(scrollX, scrollY - e.Delta / 120f * ViewSize.Height / Scale / 10);
+		}
+
+		// Windows offers a dragged Bitmap under DataFormats.Bitmap too; Mono only under its type name.
+		protected override void OnDragOver(DragEventArgs e) { OfferBitmap(e.Data); base.OnDragOver(e); }
+		protected override void OnDragDrop(DragEventArgs e) { OfferBitmap(e.Data); base.OnDragDrop(e); }
+
+		private static void OfferBitmap(IDataObject d)
+		{
+			if (d != null && !d.GetDataPresent(DataFormats.Bitmap) && d.GetData(typeof(Bitmap)) is Bitmap b) d.SetData(DataFormats.Bitmap, b);
 		}
 
 		protected override void OnKeyDown(KeyEventArgs e)
