@@ -103,10 +103,11 @@ namespace FCDemoNET
 			Step step = (Step)this._stepsList.SelectedIndex;
 			int theTab = this._tab.SelectedIndex;
 
-			// Only on the ERM tab, a box whose Tag is the int 2 is hidden when it loses focus. The
-			// "is int" test also rejects a null Tag, so the null check is redundant but harmless.
+			// Only on the ERM tab, the box that OnERMTimer fades in (the first box whose Tag is the
+			// int 2) is hidden when it loses focus; an entity's button with Tag 2 stays. The "is int"
+			// test also rejects a null Tag, so the null check is redundant but harmless.
 			if (step == Step.Tables && theTab == 0 && e.Box.Tag != null && e.Box.Tag is int && 
-				((int)e.Box.Tag == 2))
+				((int)e.Box.Tag == 2) && e.Box == _flowChart.FindBox(2))
 			{
 				e.Box.Visible = false;
 			}

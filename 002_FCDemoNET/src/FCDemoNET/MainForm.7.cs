@@ -304,6 +304,12 @@ namespace FCDemoNET
 					e.Element.AppendChild(pageElement);
 				}
 			}
+			else if (e.Control != null)
+			{
+				// Form designer and control diagram: other controls keep their text (captions,
+				// the rich edits' contents).
+				e.Element.SetAttribute("Text", e.Control.Text);
+			}
 		}
 
 		private void OnControlHostDeserializing(object sender, ControlHostSerializeArgs e)
@@ -354,6 +360,8 @@ namespace FCDemoNET
 				if (e.Element.HasAttribute("CurrentPage"))
 					album.CurrentPage = System.Xml.XmlConvert.ToInt32(e.Element.GetAttribute("CurrentPage"));
 			}
+			else if (e.Control != null && e.Element.HasAttribute("Text"))
+				e.Control.Text = e.Element.GetAttribute("Text");
 		}
 
 		private void OnControlHostCreated(object sender, ControlHostEventArgs e)
