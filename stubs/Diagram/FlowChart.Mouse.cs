@@ -318,6 +318,15 @@ namespace MindFusion.FlowChartX
 			}
 		}
 
+		/// <summary>The chart acts on right clicks itself: a context menu of a control around it (a ruler's) is not shown
+		/// for clicks in the chart.</summary>
+		protected override void WndProc(ref Message m)
+		{
+			const int WM_CONTEXTMENU = 0x7B;
+			if (m.Msg == WM_CONTEXTMENU && ContextMenu == null && ContextMenuStrip == null) return;
+			base.WndProc(ref m);
+		}
+
 		protected override void OnMouseWheel(MouseEventArgs e)
 		{
 			base.OnMouseWheel(e);
