@@ -311,23 +311,16 @@ namespace FCDemoNET
 				if (key == "")
 					return;
 
-				// The photo album sample links records to their albums after loading, through
-				// hostRefMap. Other loads (File > Open) link them here; every host is loaded by
-				// now.
+				// Every host is loaded by now, so the record is linked to its album here. The photo
+				// album sample links the records it finds in hostRefMap again after its own load.
+				ControlHost host = _flowChart.FindControlHost(key);
+				if (host != null)
+				{
+					record.Host = host;
+					record.PhotoAlbum = host.Control as MindFusion.Controls.PhotoAlbum;
+				}
 				if (hostRefMap != null)
-				{
-					if (!hostRefMap.ContainsKey(key))
-						hostRefMap.Add(key, record);
-				}
-				else
-				{
-					ControlHost host = _flowChart.FindControlHost(key);
-					if (host != null)
-					{
-						record.Host = host;
-						record.PhotoAlbum = host.Control as MindFusion.Controls.PhotoAlbum;
-					}
-				}
+					hostRefMap[key] = record;
 			}
 			else if (album != null)
 			{
