@@ -11,37 +11,8 @@ using Path = System.IO.Path;
 
 /// <summary>002_FCDemoNET: the Graphs, Arrows, Visual XML, Miscellaneous and Overview samples.</summary>
 [TestFixture]
-public class FCDemoGraphsTests
+public class FCDemoGraphsTests : FCDemoFixture
 {
-	FCDemoNET.MainForm form;
-	FlowChart fc;
-
-	[OneTimeSetUp]
-	public void PlaceFiles() { new FCDemoTests().PlaceFiles(); }
-
-	[SetUp]
-	public void Open()
-	{
-		form = new FCDemoNET.MainForm();
-		form.Show();
-		Application.DoEvents();
-		fc = UI.Field<FlowChart>(form, "_flowChart");
-	}
-
-	[TearDown]
-	public void Close()
-	{
-		UI.Field<Form>(form, "_overview").Dispose();
-		form.Dispose();
-	}
-
-	void Show(Step step, int tab)
-	{
-		UI.Field<ListBox>(form, "_stepsList").SelectedIndex = (int)step;
-		if (tab >= 0) UI.Field<TabControl>(form, "_tab").SelectedIndex = tab;
-		Application.DoEvents();
-	}
-
 	void Press(string button) { UI.Field<Button>(form, button).PerformClick(); }
 
 	/// <summary>Runs act and returns the text of the message box it shows (closing it), or null.</summary>

@@ -9,32 +9,14 @@ using NUnit.Framework;
 
 /// <summary>002_FCDemoNET: the "Automatic layouts" tabs, each run through its Layout button.</summary>
 [TestFixture]
-public class FCDemoLayoutTests
+public class FCDemoLayoutTests : FCDemoFixture
 {
-	FCDemoNET.MainForm form;
-	FlowChart fc;
-
-	[OneTimeSetUp]
-	public void PlaceFiles() { new FCDemoTests().PlaceFiles(); }
-
 	[SetUp]
-	public void Open()
+	public void OpenLayouts()
 	{
-		form = new FCDemoNET.MainForm();
-		form.Show();
 		Field<ListBox>("_stepsList").SelectedIndex = 8;
 		Application.DoEvents();
-		fc = Field<FlowChart>("_flowChart");
 	}
-
-	[TearDown]
-	public void Close()
-	{
-		Field<Form>("_overview").Dispose();
-		form.Dispose();
-	}
-
-	T Field<T>(string name) { return UI.Field<T>(form, name); }
 
 	void Tab(int index) { Field<TabControl>("_tab").SelectedIndex = index; Application.DoEvents(); }
 

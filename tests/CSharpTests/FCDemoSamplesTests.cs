@@ -12,42 +12,8 @@ using Path = System.IO.Path;
 
 /// <summary>002_FCDemoNET: the Flowcharts, Tables, Control hosting and Networking samples.</summary>
 [TestFixture]
-public class FCDemoSamplesTests
+public class FCDemoSamplesTests : FCDemoFixture
 {
-	FCDemoNET.MainForm form;
-	FlowChart fc;
-	string dir;
-
-	[OneTimeSetUp]
-	public void PlaceFiles() { new FCDemoTests().PlaceFiles(); }
-
-	[SetUp]
-	public void Open()
-	{
-		form = new FCDemoNET.MainForm();
-		form.Show();
-		Application.DoEvents();
-		fc = UI.Field<FlowChart>(form, "_flowChart");
-		dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName;
-	}
-
-	[TearDown]
-	public void Close()
-	{
-		UI.Field<Form>(form, "_overview").Dispose();
-		form.Dispose();
-		Directory.Delete(dir, true);
-	}
-
-	T Field<T>(string name) { return UI.Field<T>(form, name); }
-
-	void Show(Step step, int tab)
-	{
-		Field<ListBox>("_stepsList").SelectedIndex = (int)step;
-		Field<TabControl>("_tab").SelectedIndex = tab;
-		Application.DoEvents();
-	}
-
 	void Press(string button) { Field<Button>(button).PerformClick(); Application.DoEvents(); }
 
 	static PointF Center(Node n) { RectangleF r = n.BoundingRect; return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2); }

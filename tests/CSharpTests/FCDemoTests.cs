@@ -11,55 +11,10 @@ using Path = System.IO.Path;
 
 /// <summary>002_FCDemoNET: the shell (start, steps, source view) and its menus.</summary>
 [TestFixture]
-public class FCDemoTests
+public class FCDemoTests : FCDemoFixture
 {
-	FCDemoNET.MainForm form;
-	FlowChart fc;
-	Form overview;
-	string dir;
+	Form overview { get { return Field<Form>("_overview"); } }
 
-	/// <summary>The demo reads its files from the folder of the running program, here the test runner's, so they
-	/// are copied there (and left, since other runs may use them too). Sample files not written yet are stood in
-	/// for by 1.fns, but never replace a file that is there.</summary>
-	[OneTimeSetUp]
-	public void PlaceFiles()
-	{
-		string from = Path.GetDirectoryName(typeof(FCDemoNET.MainForm).Assembly.Location);
-		string to = Path.GetDirectoryName(Application.ExecutablePath);
-		var files = new[] { "texts.txt", "Sources.xml", "People.xml", "ControlContents.wmf", "Purchase.htm" }
-			.Concat(Enumerable.Range(1, 32).Select(i => i + ".fns"));
-		foreach (string f in files)
-		{
-			string source = Path.Combine(from, f), target = Path.Combine(to, f);
-			if (!File.Exists(source))
-			{
-				if (!File.Exists(target)) File.Copy(Path.Combine(from, "1.fns"), target);
-			}
-			else if (!File.Exists(target) || !File.ReadAllBytes(source).SequenceEqual(File.ReadAllBytes(target)))
-				File.Copy(source, target, true);
-		}
-	}
-
-	[SetUp]
-	public void Open()
-	{
-		form = new FCDemoNET.MainForm();
-		form.Show();
-		Application.DoEvents();
-		fc = UI.Field<FlowChart>(form, "_flowChart");
-		overview = UI.Field<Form>(form, "_overview");
-		dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName;
-	}
-
-	[TearDown]
-	public void Close()
-	{
-		overview.Dispose();
-		form.Dispose();
-		Directory.Delete(dir, true);
-	}
-
-	T Field<T>(string name) { return UI.Field<T>(form, name); }
 	void Menu(string name) { Field<MenuItem>(name).PerformClick(); Application.DoEvents(); }
 	void Popup(string name) { UI.Call(Field<Menu>(name), "OnPopup", EventArgs.Empty); }
 
