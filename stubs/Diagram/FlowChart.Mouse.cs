@@ -79,7 +79,7 @@ namespace MindFusion.FlowChartX
 			if (downObj is Table t && t.Scrollable && (t.ScrollButton(0).Contains(p) || t.ScrollButton(1).Contains(p)))
 			{ drag = Drag.TableScroll; return; }
 			// A locked node is background for drawing new nodes on it (a click still clicks it).
-			bool onLocked = e.Button == MouseButtons.Left && downObj is Node ln && ln.Locked && CanCreateNodes;
+			bool onLocked = downObj is Node ln && ln.Locked && CanCreateNodes;
 			if (e.Button == MouseButtons.Left && downObj is Node n && !onLocked)
 			{
 				if (n.Selected || Behavior == BehaviorType.Modify || !CanCreateArrows)

@@ -52,6 +52,13 @@ public class InteractiveTableTests
 	}
 
 	[Test]
+	public void RightDragOnTheInstructionBoxDrawsATable()
+	{
+		UI.Drag(fc, new PointF(20, 20), new PointF(60, 60), MouseButtons.Right);
+		Assert.That(fc.Tables.Count, Is.EqualTo(1));
+	}
+
+	[Test]
 	public void ClickingACellShowsTheComboOverThatRowAndEagleIsWritten()
 	{
 		Table t = DrawTable();
