@@ -172,8 +172,11 @@ namespace MindFusion.FlowChartX
 					pen.DashStyle = DashStyle.Dash;
 					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
 				}
-				foreach (PointF p in HandlePoints())
+				PointF[] hp = HandlePoints();
+				for (int i = 0; i < hp.Length; i++)
 				{
+					if ((EnabledHandles & (Handles)(1 << i)) == 0) continue;
+					PointF p = hp[i];
 					var hr = new RectangleF(p.X - size / 2, p.Y - size / 2, size, size);
 					g.FillRectangle(br, hr);
 					g.DrawRectangle(pen, hr.X, hr.Y, hr.Width, hr.Height);
