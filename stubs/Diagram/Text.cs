@@ -38,7 +38,7 @@ namespace MindFusion.FlowChartX
 			var runs = new List<Run>();
 			int b = 0, i = 0, u = 0;
 			var colors = new Stack<Color>(); colors.Push(color);
-			foreach (Match m in Regex.Matches(text, @"<(/?)(b|i|u|color)(=[^>]*)?>|\r?\n|[^<\s]+|<|[ \t]+", RegexOptions.IgnoreCase))
+			foreach (Match m in Regex.Matches(text, @"<(/?)(b|i|u|color)(=[^>]*)?>|\r?\n|(?:[^<\s]|<(?!/?(?:b|i|u|color)(?:=[^>]*)?>))+|[ \t]+", RegexOptions.IgnoreCase))
 			{
 				string s = m.Value;
 				if (m.Groups[2].Success)
@@ -72,7 +72,7 @@ namespace MindFusion.FlowChartX
 			Func<FontStyle, Font> F = st =>
 			{
 				Font f;
-				if (!fonts.TryGetValue(st, out f)) fonts[st] = f = new Font(font, st);
+				if (!fonts.TryGetValue(st, out f)) fonts[st] = f = new Font(font, font.Style | st);
 				return f;
 			};
 			bool wrap = (fmt.FormatFlags & StringFormatFlags.NoWrap) == 0;
