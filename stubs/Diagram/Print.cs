@@ -82,6 +82,8 @@ namespace MindFusion.FlowChartX
 		{
 			PrintOptions o = PrintOptions;
 			RectangleF doc = docExtents;
+			// Mono hands every page the same Graphics: each page starts from the state the document began with.
+			var clean = g.Save();
 			// Mono places text wrongly unless the page unit is the device's own: points on a printer, hundredths in a preview.
 			float k = preview ? 1 : 0.72f;
 			if (!preview) g.PageUnit = GraphicsUnit.Point;
@@ -100,7 +102,7 @@ namespace MindFusion.FlowChartX
 			if (o.EnableBackground) using (var br = BackBrush.CreateGdiBrush(doc)) g.FillRectangle(br, area);
 			noInterior = !o.EnableInterior;
 			try { DrawObjects(g, area, o.EnableShadows); }
-			finally { noInterior = false; }
+			finally { noInterior = false; g.Restore(clean); }
 			return index + 1 < cols * rows;
 		}
 	}
