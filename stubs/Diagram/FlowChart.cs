@@ -62,7 +62,7 @@ namespace MindFusion.FlowChartX
 		public ArrowStyle ArrowStyle { get; set; } = ArrowStyle.Polyline;
 		public CustomDraw ArrowCustomDraw { get; set; }
 		public bool ArrowsSplittable { get; set; }
-		public Brush BackBrush { get; set; } = new SolidBrush(Color.White);
+		public Brush BackBrush { get; set; } = new SolidBrush(Color.FromArgb(224, 224, 224));
 		public new Color BackColor { get { return BackBrush.MainColor; } set { BackBrush = new SolidBrush(value); Invalidate(); } }
 		public BehaviorType Behavior { get; set; } = BehaviorType.FlowChart;
 		public Brush BoxBrush { get; set; } = new SolidBrush(Color.FromArgb(220, 220, 255));
