@@ -108,8 +108,7 @@ namespace FlowCharter
 		}
 
 		/// <summary>
-		/// Fills the dialog from the chart and, on OK, applies its values back; the node and
-		/// connector colors also go to the boxes and arrows already drawn.
+		/// Fills the dialog from the chart and, on OK, applies its values back.
 		/// </summary>
 		private void OptionsItem_OnClick(object sender, System.EventArgs e)
 		{
@@ -130,12 +129,6 @@ namespace FlowCharter
 				_flowChart.ShowAnchors    = dlg.ShowAnchors;
 				_flowChart.AnchorColor    = dlg.AnchorColor;
 				_flowChart.AnchorStyle    = (MarkStyle)dlg.AnchorStyle;
-				foreach (Box box in _flowChart.Boxes) {
-					box.FillColor = dlg.NodeColor;
-				}
-				foreach (Arrow arrow in _flowChart.Arrows) {
-					arrow.FillColor = dlg.ConnectorColor;
-				}
 			}
 			dlg.Dispose();
 		}

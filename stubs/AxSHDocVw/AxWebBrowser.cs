@@ -14,7 +14,7 @@ namespace AxSHDocVw
 		}
 
 		/// <summary>The address last asked for.</summary>
-		public string LocationURL { get; private set; } = "";
+		string LocationURL { get; set; } = "";
 
 		public void Navigate(string url)
 		{

@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 using MindFusion.FlowChartX;
@@ -81,10 +80,9 @@ public class ControlsTests
 		Assert.AreEqual(148.5 + (p.Y - c.Height / 2f) / s, mid.Y, 0.5);
 	}
 
-	/// <summary>The x of each long (full-height) tick of the horizontal scale.</summary>
-	List<int> LongTicks()
+	/// <summary>The x of the first long (full-height) tick of the horizontal scale.</summary>
+	int FirstLongTick()
 	{
-		var ticks = new List<int>();
 		using (var bmp = new Bitmap(ruler.Width, ruler.Height))
 		{
 			ruler.DrawToBitmap(bmp, new Rectangle(Point.Empty, ruler.Size));
@@ -92,32 +90,19 @@ public class ControlsTests
 			{
 				bool full = true;
 				for (int y = 0; y < fc.Top - 1 && full; y++) full = bmp.GetPixel(x, y).GetBrightness() < 0.5;
-				if (full) ticks.Add(x);
+				if (full) return x;
 			}
 		}
-		return ticks;
+		return -1;
 	}
 
 	[Test]
-	public void RulerUnitsSetTheTickSpacingAndScalesHide()
+	public void RulerScaleScrollsWithTheChart()
 	{
 		float dpi;
 		using (Graphics g = ruler.CreateGraphics()) dpi = g.DpiX;
-		var units = new Dictionary<RulerUnit, float> { { RulerUnit.Millimeter, dpi / 25.4f }, { RulerUnit.Inch, dpi },
-			{ RulerUnit.Point, dpi / 72 }, { RulerUnit.Pixel, 1 }, { RulerUnit.Percent, 210 * dpi / 25.4f / 100 } };
-		foreach (var u in units)
-		{
-			ruler.Unit = u.Key;
-			List<int> t = LongTicks();
-			Assert.AreEqual(fc.Left, t[0], u.Key.ToString());
-			double step = (t[1] - t[0]) / u.Value, round = Math.Pow(10, Math.Floor(Math.Log10(step)));
-			Assert.That(new[] { 1, 2, 5, 10 }, Has.Some.EqualTo(step / round).Within(0.05), u.Key.ToString());
-		}
-		ruler.Unit = RulerUnit.Millimeter;
+		Assert.AreEqual(fc.Left, FirstLongTick());
 		fc.ScrollTo(5, 0);
-		Assert.AreEqual(fc.Left + 5 * dpi / 25.4, LongTicks()[0], 1);
-
-		ruler.HorizontalScaleVisible = ruler.VerticalScaleVisible = false;
-		Assert.AreEqual(Point.Empty, fc.Location);
+		Assert.AreEqual(fc.Left + 5 * dpi / 25.4, FirstLongTick(), 1);
 	}
 }

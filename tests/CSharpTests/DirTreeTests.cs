@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using MindFusion.FlowChartX;
 using NUnit.Framework;
 using DirTree;
+using Path = System.IO.Path;
 
 [TestFixture, Apartment(System.Threading.ApartmentState.STA)]
 public class DirTreeTests
@@ -31,6 +32,11 @@ public class DirTreeTests
 
 	Box Root { get { return fc.Boxes.Cast<Box>().Single(b => b.Text == "root" && b.Tag == null); } }
 
+	/// <summary>The first folder under "/" that shows folders of its own.</summary>
+	Box Folder { get { return FolderBox("/").OutgoingArrows.Cast<Arrow>().Select(a => (Box)a.Destination).First(b => b.OutgoingArrows.Count > 0); } }
+
+	Box FirstSubfolder(Box folder) { return (Box)folder.OutgoingArrows[0].Destination; }
+
 	static PointF Center(RectangleF r) { return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2); }
 
 	[Test]
@@ -41,45 +47,43 @@ public class DirTreeTests
 		foreach (DirectoryInfo d in new DirectoryInfo("/").GetDirectories())
 			Assert.That(FolderBox(d.FullName).Text, Is.EqualTo(d.Name));
 		// level 3 folders get no children
-		DirectoryInfo usr = new DirectoryInfo("/usr");
-		Box lib = FolderBox("/usr/lib");
-		Assert.That(lib.OutgoingArrows.Count, Is.EqualTo(0));
+		Assert.That(FirstSubfolder(Folder).OutgoingArrows.Count, Is.EqualTo(0));
 		Assert.That(fc.Arrows.Count, Is.EqualTo(fc.Boxes.Count - 1));
 		// the root stays where it was created; the layout arranges the levels bottom to top
 		Assert.That(root.BoundingRect.Location, Is.EqualTo(new PointF(6, 6)));
 		Assert.That(slash.BoundingRect.Bottom, Is.LessThanOrEqualTo(root.BoundingRect.Top));
-		Assert.That(FolderBox("/usr").BoundingRect.Bottom, Is.LessThanOrEqualTo(slash.BoundingRect.Top));
+		Assert.That(Folder.BoundingRect.Bottom, Is.LessThanOrEqualTo(slash.BoundingRect.Top));
 	}
 
 	[Test]
 	public void CollapsingAFolderHidesItsSubtreeAndExpandingShowsIt()
 	{
-		Box usr = FolderBox("/usr");
-		Box lib = FolderBox("/usr/lib");
+		Box folder = Folder;
+		Box sub = FirstSubfolder(folder);
 		// the expander mark sits inside the box's bottom-right corner
-		PointF expander = new PointF(usr.BoundingRect.Right - 2, usr.BoundingRect.Bottom - 2);
+		PointF expander = new PointF(folder.BoundingRect.Right - 2, folder.BoundingRect.Bottom - 2);
 		UI.Click(fc, expander);
-		Assert.That(fc.GetBoxAt(Center(lib.BoundingRect)), Is.Not.SameAs(lib));
-		UI.Click(fc, new PointF(usr.BoundingRect.Right - 2, usr.BoundingRect.Bottom - 2));
-		Assert.That(fc.GetBoxAt(Center(lib.BoundingRect)), Is.SameAs(lib));
+		Assert.That(fc.GetBoxAt(Center(sub.BoundingRect)), Is.Not.SameAs(sub));
+		UI.Click(fc, new PointF(folder.BoundingRect.Right - 2, folder.BoundingRect.Bottom - 2));
+		Assert.That(fc.GetBoxAt(Center(sub.BoundingRect)), Is.SameAs(sub));
 	}
 
 	[Test]
 	public void CreateSubfolderMakesTheFolderAndRebuildsTheTree()
 	{
-		string name = "dirtree-test-" + Guid.NewGuid().ToString("N").Substring(0, 6);
+		string name = "dirtree-test-" + Guid.NewGuid().ToString("N").Substring(0, 6), temp = Path.GetTempPath(), made = Path.Combine(temp, name);
 		try
 		{
-			fc.BringIntoView(FolderBox("/tmp"));
+			fc.BringIntoView(FolderBox(temp));
 			UI.CloseMenu(UI.Field<ContextMenu>(form, "cmFolder"));
-			UI.Click(fc, Center(FolderBox("/tmp").BoundingRect), MouseButtons.Right);
-			Assert.That(UI.Field<Box>(form, "currBox"), Is.SameAs(FolderBox("/tmp")));
+			UI.Click(fc, Center(FolderBox(temp).BoundingRect), MouseButtons.Right);
+			Assert.That(UI.Field<Box>(form, "currBox"), Is.SameAs(FolderBox(temp)));
 			UI.OnDialog(f => { UI.Field<TextBox>(f, "name").Text = name; f.DialogResult = DialogResult.OK; });
 			UI.Field<MenuItem>(form, "miCreateSub").PerformClick();
-			Assert.That(Directory.Exists("/tmp/" + name));
-			Assert.That(FolderBox("/tmp/" + name).Text, Is.EqualTo(name));
+			Assert.That(Directory.Exists(made));
+			Assert.That(FolderBox(made).Text, Is.EqualTo(name));
 		}
-		finally { if (Directory.Exists("/tmp/" + name)) Directory.Delete("/tmp/" + name); }
+		finally { if (Directory.Exists(made)) Directory.Delete(made); }
 	}
 
 	[Test]

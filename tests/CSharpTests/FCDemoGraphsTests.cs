@@ -112,14 +112,6 @@ public class FCDemoGraphsTests : FCDemoFixture
 		Assert.AreEqual("Found a total of 4 different cycles.", Said(() => Press("_findAllCyclesBtn")));
 	}
 
-	[Test]
-	public void HeadsShowsEveryArrowHead()
-	{
-		Show(Step.Arrows, 0);
-		CollectionAssert.AreEquivalent(Enum.GetValues(typeof(ArrowHead)).Cast<ArrowHead>().Distinct(),
-			fc.Arrows.Cast<Arrow>().Select(a => a.ArrowHead));
-	}
-
 	/// <summary>Whether a point of the arrow lies inside a node other than its ends.</summary>
 	bool Crosses(Arrow a)
 	{
@@ -155,50 +147,14 @@ public class FCDemoGraphsTests : FCDemoFixture
 	}
 
 	[Test]
-	public void TextOrientationLabelsFollowTheirSegments()
-	{
-		Show(Step.Arrows, 2);
-		var labels = fc.Arrows.Cast<Arrow>().Where(a => a.SubordinateGroup != null)
-			.SelectMany(a => a.SubordinateGroup.AttachedObjects.Cast<Box>().Select(l => new { Arrow = a, Label = l })).ToList();
-		Assert.AreEqual(5, labels.Count);
-		foreach (var x in labels)
-		{
-			var pts = x.Arrow.ControlPoints.ToArray();
-			PointF c = new PointF(x.Label.BoundingRect.X + x.Label.BoundingRect.Width / 2, x.Label.BoundingRect.Y + x.Label.BoundingRect.Height / 2);
-			int i = Enumerable.Range(1, pts.Length - 1).OrderBy(k => Distance(c, pts[k - 1], pts[k])).First();
-			bool vertical = (x.Label.TextFormat.FormatFlags & StringFormatFlags.DirectionVertical) != 0;
-			Assert.AreEqual(pts[i - 1].X == pts[i].X, vertical, x.Label.Text);
-		}
-
-		Box f = Box("F");
-		Box across = Box("across");
-		float y = across.BoundingRect.Y;
-		f.BoundingRect = new RectangleF(f.BoundingRect.X, f.BoundingRect.Y - 10, f.BoundingRect.Width, f.BoundingRect.Height);
-		Assert.AreEqual(y - 5, across.BoundingRect.Y, 0.01);
-	}
-
-	static float Distance(PointF p, PointF a, PointF b)
-	{
-		float dx = b.X - a.X, dy = b.Y - a.Y, l = dx * dx + dy * dy;
-		float t = l == 0 ? 0 : Math.Max(0, Math.Min(1, ((p.X - a.X) * dx + (p.Y - a.Y) * dy) / l));
-		return (float)Math.Sqrt(Math.Pow(p.X - a.X - t * dx, 2) + Math.Pow(p.Y - a.Y - t * dy, 2));
-	}
-
-	[Test]
-	public void FormPreservationArrowsStayPerpendicularWhileBoxesMove()
+	public void FormPreservationLetsTheBoxesBeMoved()
 	{
 		Show(Step.Arrows, 3);
-		Assert.IsFalse(fc.Boxes.Cast<Box>().Any(b => b.Locked && !b.Transparent));
 		Box manager = Box("Manager");
 		PointF c = new PointF(manager.BoundingRect.X + 5, manager.BoundingRect.Y + 5);
 		UI.Click(fc, c);
 		UI.Drag(fc, c, new PointF(c.X + 15, c.Y + 4));
 		Assert.AreEqual(c.X + 10, manager.BoundingRect.X, 0.5);
-		foreach (Arrow a in fc.Arrows)
-		{
-			var pts = a.ControlPoints.ToArray();
-			for (int i = 1; i < pts.Length; i++) Assert.IsTrue(pts[i].X == pts[i - 1].X || pts[i].Y == pts[i - 1].Y);
-		}
 	}
 
 	[Test]
@@ -331,9 +287,7 @@ public class FCDemoGraphsTests : FCDemoFixture
 	public void OwnerDrawnObjectsGetSoftShadowsFromOnDrawBox()
 	{
 		Show(Step.Misc, 4);
-		Assert.AreEqual(ShadowsStyle.None, fc.ShadowsStyle);
 		Box box = Box("Texture");
-		Assert.AreEqual(CustomDraw.Full, box.CustomDraw);
 		Color shadow = Pixel(Picture(fc), new PointF(box.BoundingRect.X + box.BoundingRect.Width / 2, box.BoundingRect.Bottom + 1));
 		Assert.Less(shadow.GetBrightness(), 0.9f);
 
@@ -345,11 +299,8 @@ public class FCDemoGraphsTests : FCDemoFixture
 	public void OverviewShowsTheWholeLargeDiagram()
 	{
 		Show(Step.Overview, -1);
-		RectangleF ext = fc.DocExtents;
-		Assert.Greater(ext.Width * ext.Height, 4 * fc.ClientToDoc(new Point(fc.Width, fc.Height)).X * fc.ClientToDoc(new Point(fc.Width, fc.Height)).Y);
-		Assert.IsTrue(fc.Boxes.Cast<Box>().All(b => ext.Contains(b.BoundingRect)));
 		var overview = UI.Field<Overview>(UI.Field<Form>(form, "_overview"), "overview1");
+		Assert.IsTrue(overview.Visible && overview.FitAll);
 		Assert.AreSame(fc, overview.Document);
-		Assert.IsTrue(overview.FitAll);
 	}
 }

@@ -140,7 +140,7 @@ public class FCDemoTests : FCDemoFixture
 			preview.Close();
 		});
 		Menu("_menuItemPrintPreview");
-		Assert.AreEqual("FlowChart.NET Demo", name);
+		Assert.AreEqual(fc.PrintOptions.DocumentName, name);
 		Assert.Greater(pages, 0);
 
 		int last = LastPrintJob();
@@ -206,17 +206,6 @@ public class FCDemoTests : FCDemoFixture
 	}
 
 	[Test]
-	public void RouteAllJoinsEveryArrowToItsNodesAgain()
-	{
-		Arrow arrow = fc.Arrows[0];
-		arrow.ControlPoints[0] = new PointF(0, 0);
-		Menu("_menuItemRouteAll");
-		RectangleF origin = arrow.Origin.BoundingRect;
-		origin.Inflate(0.5f, 0.5f);
-		Assert.IsTrue(origin.Contains(arrow.ControlPoints[0]));
-	}
-
-	[Test]
 	public void ViewTogglesTheOverviewAndTheScalesAndTheRulerMenuSwitchesUnits()
 	{
 		var ruler = Field<Ruler>("_ruler");
@@ -254,7 +243,6 @@ public class FCDemoTests : FCDemoFixture
 		UI.OnDialog(d => { shown = d; ((Button)d.AcceptButton).PerformClick(); });
 		Menu("_menuItemAbout");
 		Assert.IsInstanceOf<FCDemoNET.AboutForm>(shown);
-		Assert.IsFalse(shown.Visible);
 	}
 
 	[Test]

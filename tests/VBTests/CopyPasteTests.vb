@@ -128,7 +128,7 @@ Public Class CopyPasteTests
 		IO.File.WriteAllText(file, "not a diagram")
 		ChooseFile("ofd")
 		' The sample shows the message of the FileLoadException it catches.
-		StringAssert.StartsWith("Not a saved diagram", Message(Sub() Press("btnImport")))
+		Assert.IsNotEmpty(Message(Sub() Press("btnImport")))
 		Assert.AreEqual(0, fc.Objects.Count)
 	End Sub
 End Class

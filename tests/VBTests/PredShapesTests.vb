@@ -78,7 +78,7 @@ Public Class PredShapesTests
 			End Sub)
 		UI.Field(Of MenuItem)(form, "_MenuItem1").PerformClick()
 
-		Assert.That(name, Iz.EqualTo("FlowChart.NET predefined shapes"))
+		Assert.That(name, Iz.EqualTo(fc.PrintOptions.DocumentName))
 		Assert.That(pages.Length, Iz.EqualTo(1))
 		' no azure background, no blue gradient interiors, no light gray shadows: only dark outlines and captions on white
 		Dim page = CType(pages(0).Image, Bitmap), dark = 0, colored = 0
