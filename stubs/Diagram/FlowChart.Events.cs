@@ -7,25 +7,25 @@ namespace MindFusion.FlowChartX
 {
 	public partial class FlowChart
 	{
-		public event ArrowEvent ArrowActivated, ArrowDeactivated, ArrowCreated, ArrowDeleted, ArrowModified;
+		public event ArrowEvent ArrowActivated, ArrowDeactivated, ArrowCreated, ArrowDeleted;
 		public event ArrowConfirmation ArrowSelecting, ArrowDeleting;
 		public event AttachConfirmation ArrowCreating, ArrowAttaching;
 		public event ArrowCustomDraw DrawArrow;
 
-		public event BoxEvent BoxActivated, BoxDeactivated, BoxCreated, BoxDeleted, BoxPasted;
-		public event BoxConfirmation BoxSelecting, BoxDeleting, BoxCreating, BoxInplaceEditing;
-		public event BoxMouseEvent BoxClicked, BoxDblClicked, BoxModified;
+		public event BoxEvent BoxActivated, BoxDeactivated, BoxCreated, BoxPasted;
+		public event BoxConfirmation BoxDeleting;
+		public event BoxMouseEvent BoxClicked, BoxModified;
 		public event BoxCustomDraw DrawBox;
 
 		public event TableEvent TableActivated, TableDeactivated, TableCreated, TableDeleted;
-		public event TableConfirmation TableSelecting, TableDeleting, TableCreating, TableInplaceEditing;
-		public event TableMouseEvent TableClicked, TableCellClicked, TableDblClicked, TableModified;
+		public event TableConfirmation TableDeleting, TableInplaceEditing;
+		public event TableMouseEvent TableClicked, TableCellClicked, TableDblClicked;
 
-		public event ControlHostEvent ControlHostActivated, ControlHostDeactivated, ControlHostCreated, ControlHostDeleted;
+		public event ControlHostEvent ControlHostActivated, ControlHostDeactivated, ControlHostCreated;
 		public event ControlHostSerializeEvent ControlHostSerializing, ControlHostDeserializing;
 		public event ControlHostPaint PaintControlHost;
 
-		public event DocMouseEvent DocClicked, DocDblClicked;
+		public event DocMouseEvent DocClicked;
 		public event NodeEventHandler TreeCollapsed, TreeExpanded;
 		public event SelectionEvent SelectionChanged;
 

@@ -167,7 +167,6 @@ namespace MindFusion.FlowChartX
 						foreach (Node n in d == Drag.Move && moving != null ? new List<Node>(moving.Keys) : new List<Node> { (Node)downObj })
 						{
 							if (n is Box b) BoxModified?.Invoke(this, new BoxMouseArgs(b, e.Button, p.X, p.Y));
-							else if (n is Table t) TableModified?.Invoke(this, new TableMouseArgs(t, e.Button, -1, -1, p.X - t.rect.X, p.Y - t.rect.Y));
 						}
 						break;
 					case Drag.CreateNode: CreateNode(Helper.Normalize(RectangleF.FromLTRB(downDoc.X, downDoc.Y, p.X, p.Y))); break;
@@ -201,7 +200,7 @@ namespace MindFusion.FlowChartX
 			if (o == null)
 			{
 				if (e.Button == MouseButtons.Left && (ModifierKeys & Keys.Control) == 0) selection.Clear();
-				(dbl ? DocDblClicked : DocClicked)?.Invoke(this, new MousePosArgs(e.Button, p.X, p.Y));
+				if (!dbl) DocClicked?.Invoke(this, new MousePosArgs(e.Button, p.X, p.Y));
 				return;
 			}
 			if (e.Button == MouseButtons.Left)
@@ -211,7 +210,7 @@ namespace MindFusion.FlowChartX
 			}
 			if (o is Box b)
 			{
-				(dbl ? BoxDblClicked : BoxClicked)?.Invoke(this, new BoxMouseArgs(b, e.Button, p.X, p.Y));
+				if (!dbl) BoxClicked?.Invoke(this, new BoxMouseArgs(b, e.Button, p.X, p.Y));
 				if (dbl && AllowInplaceEdit && !b.Locked) StartInplaceEdit(b, -1, -1);
 			}
 			else if (o is Table t)
@@ -232,7 +231,6 @@ namespace MindFusion.FlowChartX
 			if (createKind == 1)
 			{
 				var t = new Table(this, TableColumnCount, TableRowCount) { rect = r };
-				if (TableCreating != null) { var c = new TableConfirmArgs(t); TableCreating(this, c); if (!c.Confirm) return; }
 				Add(t); n = t;
 			}
 			else if (createKind == 2)
@@ -245,7 +243,6 @@ namespace MindFusion.FlowChartX
 			else
 			{
 				var b = new Box(this) { rect = r };
-				if (BoxCreating != null) { var c = new BoxConfirmArgs(b); BoxCreating(this, c); if (!c.Confirm) return; }
 				Add(b); n = b;
 			}
 			if (SelectAfterCreate) selection.Change(n);
@@ -371,7 +368,6 @@ namespace MindFusion.FlowChartX
 			string text;
 			if (o is Box b)
 			{
-				if (BoxInplaceEditing != null) { var c = new BoxConfirmArgs(b); BoxInplaceEditing(this, c); if (!c.Confirm) return; }
 				r = b.rect; text = b.Text;
 			}
 			else

@@ -226,10 +226,8 @@ namespace MindFusion.FlowChartX
 			Dirty = true;
 			if (raise)
 			{
-				if (obj is Box rb) BoxDeleted?.Invoke(this, new BoxEventArgs(rb));
-				else if (obj is Table rt) TableDeleted?.Invoke(this, new TableEventArgs(rt));
+				if (obj is Table rt) TableDeleted?.Invoke(this, new TableEventArgs(rt));
 				else if (obj is Arrow ra) ArrowDeleted?.Invoke(this, new ArrowEventArgs(ra));
-				else if (obj is ControlHost rh) ControlHostDeleted?.Invoke(this, new ControlHostEventArgs(rh));
 			}
 			Invalidate();
 		}
@@ -332,8 +330,6 @@ namespace MindFusion.FlowChartX
 		internal bool ConfirmSelect(ChartObject obj)
 		{
 			if (obj is Arrow a && ArrowSelecting != null) { var e = new ArrowConfirmArgs(a); ArrowSelecting(this, e); return e.Confirm; }
-			if (obj is Box b && BoxSelecting != null) { var e = new BoxConfirmArgs(b); BoxSelecting(this, e); return e.Confirm; }
-			if (obj is Table t && TableSelecting != null) { var e = new TableConfirmArgs(t); TableSelecting(this, e); return e.Confirm; }
 			return true;
 		}
 
