@@ -7,7 +7,7 @@ namespace MindFusion.FlowChartX
 	public enum ArrowHead { None = 0, NoHead = 0, Arrow, SmallArrow, Triangle, TriangleSolid, Closed, CircleSolid, Circle, DiamondFill, Diamond, InheritanceArrow }
 	public enum ArrowStyle { Polyline, Cascading, Bezier, Direct }
 	public enum AttachToNode { Top, Bottom, Left, Right, Center }
-	public enum BehaviorType { FlowChart, Modify, CreateBox, CreateTable, CreateArrows, CreateControlHost, CreateBoxesAndTables, DoNothing }
+	public enum BehaviorType { FlowChart, Modify, CreateBox, CreateTable, CreateArrows, CreateControlHost, CreateBoxesAndTables }
 	public enum BoxStyle { Rectangle, RoundedRectangle, Ellipse, Shape, Custom, SimpleGradient }
 	public enum CellFrameStyle { None = 0, CFS_Single = 1, SingleLine = 1, System3D = 2 }
 	public enum ColumnStyle { FixedWidth, AutoWidth, AutoGrow, Plain }
@@ -20,7 +20,7 @@ namespace MindFusion.FlowChartX
 		Move = 256, Expander = 512, All = 1023
 	}
 	public enum HandlesStyle { SquareHandles, DashFrame, HatchFrame, HatchHandles, HatchHandles2, HatchHandles3, Thick, Invisible }
-	public enum HostMouseAction { Ignore, ForwardClicksOnly, ForwardAll }
+	public enum HostMouseAction { Ignore, ForwardClicksOnly }
 	public enum ImageAlign
 	{
 		Center, Fit, Stretch, Tile, LeftTop, MiddleTop, RightTop, LeftMiddle, RightMiddle,
@@ -29,7 +29,7 @@ namespace MindFusion.FlowChartX
 	public enum ModificationStyle { SelectedOnly, AutoHandles }
 	public enum Orientation { Auto, Horizontal, Vertical }
 	public enum RulerUnit { Millimeter, Inch, Point, Pixel, Percent }
-	public enum SelectionStyle { SelectionHandles, ResizeHandlesAlways, Frame }
+	public enum SelectionStyle { ResizeHandlesAlways }
 	public enum ShadowsStyle { None, OneLevel }
 	public enum TableStyle { Rectangle, RoundedRectangle }
 }

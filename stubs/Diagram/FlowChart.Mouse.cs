@@ -53,7 +53,7 @@ namespace MindFusion.FlowChartX
 			return -1;
 		}
 
-		private bool CanCreateNodes { get { return Behavior != BehaviorType.Modify && Behavior != BehaviorType.CreateArrows && Behavior != BehaviorType.DoNothing; } }
+		private bool CanCreateNodes { get { return Behavior != BehaviorType.Modify && Behavior != BehaviorType.CreateArrows; } }
 		private bool CanCreateArrows { get { return Behavior == BehaviorType.FlowChart || Behavior == BehaviorType.CreateArrows || Behavior == BehaviorType.CreateBoxesAndTables; } }
 
 		protected override void OnMouseDown(MouseEventArgs e)

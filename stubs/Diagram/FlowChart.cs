@@ -259,8 +259,6 @@ namespace MindFusion.FlowChartX
 		}
 
 		public Box FindBox(object tag) { foreach (Box b in boxes) if (Equals(b.Tag, tag)) return b; return null; }
-		public Table FindTable(object tag) { foreach (Table t in tables) if (Equals(t.Tag, tag)) return t; return null; }
-		public Arrow FindArrow(object tag) { foreach (Arrow a in arrows) if (Equals(a.Tag, tag)) return a; return null; }
 		public ControlHost FindControlHost(object tag) { foreach (ControlHost h in hosts) if (Equals(h.Tag, tag)) return h; return null; }
 		public Group FindGroup(object tag) { foreach (Group g in groups) if (Equals(g.Tag, tag)) return g; return null; }
 
@@ -377,7 +375,6 @@ namespace MindFusion.FlowChartX
 			set { zoom = Math.Max(1, Math.Min(value, 5000)); SetScroll(scrollX, scrollY, true); }
 		}
 
-		public float ScrollX { get { return scrollX; } set { SetScroll(value, scrollY, true); } }
 		public float ScrollY { get { return scrollY; } set { SetScroll(scrollX, value, true); } }
 		public void ScrollTo(float x, float y) { SetScroll(x, y, true); }
 

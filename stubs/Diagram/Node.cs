@@ -79,11 +79,8 @@ namespace MindFusion.FlowChartX
 			set { if (expanded != value) { if (value) Expand(); else Collapse(); } }
 		}
 
-		/// <summary>An expander is shown when the chart allows it and the node has outgoing arrows.</summary>
-		public bool Expandable { get { return fc != null && fc.BoxesExpandable && outgoing.Count > 0; } }
-
-		public void Collapse() { expanded = false; fc?.UpdateCollapsed(); Repaint(); }
-		public void Expand() { expanded = true; fc?.UpdateCollapsed(); Repaint(); }
+		internal void Collapse() { expanded = false; fc?.UpdateCollapsed(); Repaint(); }
+		internal void Expand() { expanded = true; fc?.UpdateCollapsed(); Repaint(); }
 
 		internal override bool Shown { get { return Visible && !hiddenByCollapse; } }
 		internal override RectangleF Bounds { get { return rect; } }

@@ -33,7 +33,7 @@ namespace MindFusion.FlowChartX
 			return true;
 		}
 
-		public void RemoveObject(ChartObject obj)
+		internal void RemoveObject(ChartObject obj)
 		{
 			if (!objects.Remove(obj)) return;
 			fc.OnSelectionChanged(objects.Count > 0 ? objects[objects.Count - 1] : null);

@@ -26,9 +26,9 @@ namespace MindFusion.FlowChartX
 		public string Id { get; private set; }
 
 		/// <summary>The outline scaled to the rectangle (filled and framed).</summary>
-		public GraphicsPath GetOutline(RectangleF r) { return Build(outline, r); }
+		internal GraphicsPath GetOutline(RectangleF r) { return Build(outline, r); }
 		/// <summary>Inner lines drawn over the fill, or null.</summary>
-		public GraphicsPath GetDecoration(RectangleF r) { return decoration.Count == 0 ? null : Build(decoration, r); }
+		internal GraphicsPath GetDecoration(RectangleF r) { return decoration.Count == 0 ? null : Build(decoration, r); }
 
 		private static GraphicsPath Build(List<KeyValuePair<char, float[]>> figs, RectangleF r)
 		{
@@ -152,7 +152,7 @@ namespace MindFusion.FlowChartX
 			return string.Join(",", Array.ConvertAll(outline[0].Value, v => ((int)v).ToString()));
 		}
 
-		public static ShapeTemplate FromString(string s)
+		internal static ShapeTemplate FromString(string s)
 		{
 			if (string.IsNullOrEmpty(s)) return null;
 			if (char.IsDigit(s[0])) return new ShapeTemplate(Array.ConvertAll(s.Split(','), byte.Parse));

@@ -88,9 +88,9 @@ namespace MindFusion.FlowChartX.LayoutSystem
 		/// <summary>Nodes that link to each other much more than to the rest are kept together, and the groups apart.</summary>
 		public bool EnableClusters { get; set; }
 		/// <summary>Start from random places; otherwise from where the nodes are.</summary>
-		public bool Randomize { get; set; }
+		internal bool Randomize { get; set; }
 		/// <summary>After the iterations, push apart nodes that still overlap.</summary>
-		public bool RemoveOverlaps { get; set; }
+		internal bool RemoveOverlaps { get; set; }
 		public double RepulsionFactor { get; set; } = 1.0;
 		/// <summary>The node that keeps its place; the rest is arranged around it.</summary>
 		public Node Root { get; set; }

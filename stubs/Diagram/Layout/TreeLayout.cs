@@ -23,7 +23,6 @@ namespace MindFusion.FlowChartX.LayoutSystem
 			float levelDistance, float nodeDistance, bool keepRootPosition, float xGap, float yGap, bool stretchFactor)
 			: this(root, type, reversedArrows, arrowStyle, direction, levelDistance, nodeDistance, keepRootPosition, xGap, yGap)
 		{
-			KeepGroupLayout = stretchFactor;
 		}
 
 		/// <summary>The root node; null lets the layout find it (a node with no incoming arrows).</summary>
@@ -41,7 +40,6 @@ namespace MindFusion.FlowChartX.LayoutSystem
 		/// <summary>The margins from the document's top-left corner when the root does not keep its place.</summary>
 		public float XGap { get; set; } = 10;
 		public float YGap { get; set; } = 10;
-		public bool KeepGroupLayout { get; set; }
 		public LayoutProgress Progress { get; set; }
 
 		private class T
