@@ -26,23 +26,23 @@ namespace MindFusion.FlowChartX
 
 	public class ArrowEventArgs : EventArgs
 	{
-		public ArrowEventArgs(Arrow arrow) { Arrow = arrow; }
+		internal ArrowEventArgs(Arrow arrow) { Arrow = arrow; }
 		public Arrow Arrow { get; }
 	}
 	public class ArrowConfirmArgs : ArrowEventArgs
 	{
-		public ArrowConfirmArgs(Arrow arrow) : base(arrow) { }
+		internal ArrowConfirmArgs(Arrow arrow) : base(arrow) { }
 		public bool Confirm { get; set; } = true;
 	}
 	public class ArrowDrawArgs : ArrowEventArgs
 	{
-		public ArrowDrawArgs(Arrow arrow, Graphics g) : base(arrow) { Graphics = g; }
+		internal ArrowDrawArgs(Arrow arrow, Graphics g) : base(arrow) { Graphics = g; }
 		public Graphics Graphics { get; }
 	}
 	/// <summary>Asked before an arrow is created or attached between two nodes.</summary>
 	public class AttachConfirmArgs : EventArgs
 	{
-		public AttachConfirmArgs(Arrow arrow, Node origin, Node destination) { Arrow = arrow; Origin = origin; Destination = destination; }
+		internal AttachConfirmArgs(Arrow arrow, Node origin, Node destination) { Arrow = arrow; Origin = origin; Destination = destination; }
 		public Arrow Arrow { get; }
 		public Node Origin { get; }
 		public Node Destination { get; }
@@ -50,17 +50,17 @@ namespace MindFusion.FlowChartX
 	}
 	public class BoxEventArgs : EventArgs
 	{
-		public BoxEventArgs(Box box) { Box = box; }
+		internal BoxEventArgs(Box box) { Box = box; }
 		public Box Box { get; }
 	}
 	public class BoxConfirmArgs : BoxEventArgs
 	{
-		public BoxConfirmArgs(Box box) : base(box) { }
+		internal BoxConfirmArgs(Box box) : base(box) { }
 		public bool Confirm { get; set; } = true;
 	}
 	public class BoxMouseArgs : BoxEventArgs
 	{
-		public BoxMouseArgs(Box box, MouseButtons button, float x, float y) : base(box) { Button = button; X = x; Y = y; }
+		internal BoxMouseArgs(Box box, MouseButtons button, float x, float y) : base(box) { Button = button; X = x; Y = y; }
 		public MouseButtons Button { get; }
 		/// <summary>Document coordinates of the mouse.</summary>
 		public float X { get; }
@@ -68,54 +68,54 @@ namespace MindFusion.FlowChartX
 	}
 	public class BoxDrawArgs : BoxEventArgs
 	{
-		public BoxDrawArgs(Box box, Graphics g, RectangleF rect) : base(box) { Graphics = g; Rect = rect; }
+		internal BoxDrawArgs(Box box, Graphics g, RectangleF rect) : base(box) { Graphics = g; Rect = rect; }
 		public Graphics Graphics { get; }
 		public RectangleF Rect { get; }
 	}
 	public class ControlHostEventArgs : EventArgs
 	{
-		public ControlHostEventArgs(ControlHost host) { ControlHost = host; }
+		internal ControlHostEventArgs(ControlHost host) { ControlHost = host; }
 		public ControlHost ControlHost { get; }
 	}
 	public class ControlHostPaintArgs : ControlHostEventArgs
 	{
-		public ControlHostPaintArgs(ControlHost host, Graphics g, RectangleF rect) : base(host) { Graphics = g; Rect = rect; }
+		internal ControlHostPaintArgs(ControlHost host, Graphics g, RectangleF rect) : base(host) { Graphics = g; Rect = rect; }
 		public Graphics Graphics { get; }
 		public RectangleF Rect { get; }
 	}
 	/// <summary>Lets a program store (Serializing) or restore (Deserializing) what it keeps in a hosted control.</summary>
 	public class ControlHostSerializeArgs : ControlHostEventArgs
 	{
-		public ControlHostSerializeArgs(ControlHost host, System.Xml.XmlDocument doc, System.Xml.XmlElement element) : base(host) { Document = doc; Element = element; }
+		internal ControlHostSerializeArgs(ControlHost host, System.Xml.XmlDocument doc, System.Xml.XmlElement element) : base(host) { Document = doc; Element = element; }
 		public System.Xml.XmlDocument Document { get; }
 		public System.Xml.XmlElement Element { get; }
 		public Control Control { get { return ControlHost.Control; } }
 	}
 	public class MousePosArgs : EventArgs
 	{
-		public MousePosArgs(MouseButtons button, float x, float y) { Button = button; X = x; Y = y; }
+		internal MousePosArgs(MouseButtons button, float x, float y) { Button = button; X = x; Y = y; }
 		public MouseButtons Button { get; }
 		public float X { get; }
 		public float Y { get; }
 	}
 	public class NodeEventArgs : EventArgs
 	{
-		public NodeEventArgs(Node node) { Node = node; }
+		internal NodeEventArgs(Node node) { Node = node; }
 		public Node Node { get; }
 	}
 	public class TableEventArgs : EventArgs
 	{
-		public TableEventArgs(Table table) { Table = table; }
+		internal TableEventArgs(Table table) { Table = table; }
 		public Table Table { get; }
 	}
 	public class TableConfirmArgs : TableEventArgs
 	{
-		public TableConfirmArgs(Table table) : base(table) { }
+		internal TableConfirmArgs(Table table) : base(table) { }
 		public bool Confirm { get; set; } = true;
 	}
 	public class TableMouseArgs : TableEventArgs
 	{
-		public TableMouseArgs(Table table, MouseButtons button, int column, int row, float x, float y) : base(table)
+		internal TableMouseArgs(Table table, MouseButtons button, int column, int row, float x, float y) : base(table)
 		{ Button = button; Column = column; Row = row; X = x; Y = y; }
 		public MouseButtons Button { get; }
 		/// <summary>Cell column and row; Row is -1 on the caption, Column -1 outside the columns.</summary>

@@ -10,7 +10,6 @@ namespace MindFusion.FlowChartX
 	/// <summary>A path: its nodes in order and the arrows between them (a cycle lists its first node once).</summary>
 	public class Path
 	{
-		public Path() { }
 		public NodeCollection Nodes { get; } = new NodeCollection();
 		public ArrowCollection Links { get; } = new ArrowCollection();
 

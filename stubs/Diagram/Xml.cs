@@ -9,7 +9,7 @@ namespace MindFusion.FlowChartX.Xml
 	/// <summary>Asks for (writing) or gives (reading) the string form of an object's Tag.</summary>
 	public class SerializeTagArgs : EventArgs
 	{
-		public SerializeTagArgs(object obj, object tag, string representation) { Object = obj; Tag = tag; Representation = representation; }
+		internal SerializeTagArgs(object obj, object tag, string representation) { Object = obj; Tag = tag; Representation = representation; }
 		/// <summary>The object whose tag is written or read: a ChartObject, Group or AnchorPoint.</summary>
 		public object Object { get; }
 		public object Tag { get; set; }

@@ -80,7 +80,6 @@ namespace MindFusion.FlowChartX.LayoutSystem
 	/// <summary>Force-directed layout: arrows pull their nodes to NodeDistance apart (border to border), all nodes push each other away.</summary>
 	public class SpringLayout
 	{
-		public SpringLayout() { }
 		public SpringLayout(int iterations, float nodeDistance, bool removeOverlaps, bool randomize)
 		{ Iterations = iterations; NodeDistance = nodeDistance; RemoveOverlaps = removeOverlaps; Randomize = randomize; }
 		public int Iterations { get; set; } = 100;
