@@ -226,10 +226,8 @@ namespace MindFusion.FlowChartX
 			Dirty = true;
 			if (raise)
 			{
-				if (obj is Box rb) BoxDeleted?.Invoke(this, new BoxEventArgs(rb));
-				else if (obj is Table rt) TableDeleted?.Invoke(this, new TableEventArgs(rt));
+				if (obj is Table rt) TableDeleted?.Invoke(this, new TableEventArgs(rt));
 				else if (obj is Arrow ra) ArrowDeleted?.Invoke(this, new ArrowEventArgs(ra));
-				else if (obj is ControlHost rh) ControlHostDeleted?.Invoke(this, new ControlHostEventArgs(rh));
 			}
 			Invalidate();
 		}
@@ -261,8 +259,6 @@ namespace MindFusion.FlowChartX
 		}
 
 		public Box FindBox(object tag) { foreach (Box b in boxes) if (Equals(b.Tag, tag)) return b; return null; }
-		public Table FindTable(object tag) { foreach (Table t in tables) if (Equals(t.Tag, tag)) return t; return null; }
-		public Arrow FindArrow(object tag) { foreach (Arrow a in arrows) if (Equals(a.Tag, tag)) return a; return null; }
 		public ControlHost FindControlHost(object tag) { foreach (ControlHost h in hosts) if (Equals(h.Tag, tag)) return h; return null; }
 		public Group FindGroup(object tag) { foreach (Group g in groups) if (Equals(g.Tag, tag)) return g; return null; }
 
@@ -332,8 +328,6 @@ namespace MindFusion.FlowChartX
 		internal bool ConfirmSelect(ChartObject obj)
 		{
 			if (obj is Arrow a && ArrowSelecting != null) { var e = new ArrowConfirmArgs(a); ArrowSelecting(this, e); return e.Confirm; }
-			if (obj is Box b && BoxSelecting != null) { var e = new BoxConfirmArgs(b); BoxSelecting(this, e); return e.Confirm; }
-			if (obj is Table t && TableSelecting != null) { var e = new TableConfirmArgs(t); TableSelecting(this, e); return e.Confirm; }
 			return true;
 		}
 
@@ -381,7 +375,6 @@ namespace MindFusion.FlowChartX
 			set { zoom = Math.Max(1, Math.Min(value, 5000)); SetScroll(scrollX, scrollY, true); }
 		}
 
-		public float ScrollX { get { return scrollX; } set { SetScroll(value, scrollY, true); } }
 		public float ScrollY { get { return scrollY; } set { SetScroll(scrollX, value, true); } }
 		public void ScrollTo(float x, float y) { SetScroll(x, y, true); }
 
