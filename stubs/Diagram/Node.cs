@@ -172,7 +172,7 @@ namespace MindFusion.FlowChartX
 				PointF[] hp = HandlePoints();
 				for (int i = 0; i < hp.Length; i++)
 				{
-					if ((EnabledHandles & (Handles)(1 << i)) == 0) continue;
+					if ((EnabledHandles & (Handles)(1 << i)) == 0 && !fc.ShowDisabledHandles) continue;
 					PointF p = hp[i];
 					var hr = new RectangleF(p.X - size / 2, p.Y - size / 2, size, size);
 					g.FillRectangle(br, hr);
