@@ -38,9 +38,12 @@ namespace MindFusion.FlowChartX
 			Pen = (Pen)a.Pen.Clone(); HeadPen = (Pen)a.HeadPen.Clone(); Brush = a.Brush; ArrowHead = a.ArrowHead; ArrowBase = a.ArrowBase;
 			HeadSize = a.HeadSize; style = a.style; segments = a.segments; CascadeOrientation = a.CascadeOrientation;
 			CustomDraw = a.CustomDraw; Tag = a.Tag; Locked = a.Locked; ToolTip = a.ToolTip; Visible = a.Visible;
+			OrgRow = a.OrgRow; DstRow = a.DstRow;
 			foreach (PointF p in a.points) points.Add(p);
 		}
 
+		/// <summary>The table rows the ends were drawn from and to, or -1 for the whole node.</summary>
+		internal int OrgRow = -1, DstRow = -1;
 		public Node Origin { get; internal set; }
 		public Node Destination { get; internal set; }
 		/// <summary>The points of the arrow, from its start to its end.</summary>
@@ -85,12 +88,17 @@ namespace MindFusion.FlowChartX
 
 		internal override bool Shown { get { return Visible && Origin != null && Destination != null && Origin.Shown && Destination.Shown; } }
 
-		/// <summary>Recomputes the points from the two nodes' positions, the style and the segment count (around the other nodes while the chart's RouteArrows is on).</summary>
+		/// <summary>Recomputes the points from the two nodes' positions (or their anchor points), the style and the segment count (around the other nodes while the chart's RouteArrows is on).</summary>
 		internal void Route()
 		{
 			if (Origin == null || Destination == null || (fc != null && fc.RouteArrows && Router.Route(this))) return;
 			RectangleF ro = Origin.rect, rd = Destination.rect;
 			PointF co = Helper.Center(ro), cd = Helper.Center(rd);
+			// Ends on anchor points (or rows) are worked out as ends on nodes of no size there.
+			PointF? sa = null, sb = null;
+			if (Origin != Destination) { sa = Origin.AnchorEnd(OrgRow, true, cd); sb = Destination.AnchorEnd(DstRow, false, sa ?? co); }
+			if (sa != null) { co = sa.Value; ro = new RectangleF(co, SizeF.Empty); }
+			if (sb != null) { cd = sb.Value; rd = new RectangleF(cd, SizeF.Empty); }
 			points.Clear();
 			if (Origin == Destination)
 			{
@@ -103,7 +111,7 @@ namespace MindFusion.FlowChartX
 			else if (style == ArrowStyle.Cascading) Cascade(ro, rd, co, cd);
 			else
 			{
-				PointF a = Origin.EdgePoint(cd), b = Destination.EdgePoint(co);
+				PointF a = sa ?? Origin.EdgePoint(cd), b = sb ?? Destination.EdgePoint(co);
 				if (style == ArrowStyle.Bezier)
 				{
 					bool vert = CascadeOrientation == Orientation.Vertical || (CascadeOrientation == Orientation.Auto && Math.Abs(b.Y - a.Y) > Math.Abs(b.X - a.X));
@@ -121,6 +129,23 @@ namespace MindFusion.FlowChartX
 			}
 			if (SubordinateGroup != null) SubordinateGroup.Update();
 			Repaint();
+		}
+
+		/// <summary>The node moved or resized from 'from': while the chart re-routes arrows (RouteArrows, DynamicArrows), and for
+		/// loops and perpendicular arrows, the arrow is routed again; otherwise its ends on the node follow it and the other points stay.</summary>
+		internal void NodeMoved(Node n, RectangleF from)
+		{
+			if (fc == null || fc.RouteArrows || fc.DynamicArrows || Origin == Destination || style == ArrowStyle.Cascading || points.Count < 2) { Route(); return; }
+			if (Origin == n) points[0] = Follow(points[0], from, n.rect);
+			if (Destination == n) points[points.Count - 1] = Follow(points[points.Count - 1], from, n.rect);
+			if (SubordinateGroup != null) SubordinateGroup.Update();
+			Repaint();
+		}
+
+		/// <summary>A point at the same place relative to rectangle 'to' as p is to 'from'.</summary>
+		private static PointF Follow(PointF p, RectangleF from, RectangleF to)
+		{
+			return new PointF(to.X + (p.X - from.X) * (from.Width > 0 ? to.Width / from.Width : 1), to.Y + (p.Y - from.Y) * (from.Height > 0 ? to.Height / from.Height : 1));
 		}
 
 		private static PointF Lerp(PointF a, PointF b, float t) { return new PointF(a.X + (b.X - a.X) * t, a.Y + (b.Y - a.Y) * t); }

@@ -171,7 +171,7 @@ namespace MindFusion.FlowChartX
 						}
 						break;
 					case Drag.CreateNode: CreateNode(Helper.Normalize(RectangleF.FromLTRB(downDoc.X, downDoc.Y, p.X, p.Y))); break;
-					case Drag.CreateArrow: CreateArrowTo((Node)downObj, NodeAt(p)); break;
+					case Drag.CreateArrow: CreateArrowTo((Node)downObj, NodeAt(p), p); break;
 					case Drag.Rubber:
 						var r = Helper.Normalize(RectangleF.FromLTRB(downDoc.X, downDoc.Y, p.X, p.Y));
 						if ((ModifierKeys & Keys.Control) == 0) selection.Clear();
@@ -254,17 +254,25 @@ namespace MindFusion.FlowChartX
 			else ControlHostCreated?.Invoke(this, new ControlHostEventArgs((ControlHost)n));
 		}
 
-		private void CreateArrowTo(Node origin, Node target)
+		/// <summary>Draws an arrow from the node (and table row) where the drag began to the one at p.</summary>
+		private void CreateArrowTo(Node origin, Node target, PointF p)
 		{
 			if (target == null || (target == origin && !AllowRefLinks)) return;
 			if (!AllowLinksRepeat) foreach (Arrow x in origin.outgoing) if (x.Destination == target) return;
-			var a = new Arrow(this, origin, target);
+			var a = new Arrow(this, origin, target) { OrgRow = RowAt(origin, downDoc), DstRow = RowAt(target, p) };
 			// Creating asks for the new arrow, Attaching for joining it to the target node.
 			if (ArrowCreating != null) { var c = new AttachConfirmArgs(a, origin, target); ArrowCreating(this, c); if (!c.Confirm) return; }
 			if (ArrowAttaching != null) { var c = new AttachConfirmArgs(a, origin, target); ArrowAttaching(this, c); if (!c.Confirm) return; }
 			Add(a);
 			if (SelectAfterCreate) selection.Change(a);
 			ArrowCreated?.Invoke(this, new ArrowEventArgs(a));
+		}
+
+		private static int RowAt(Node n, PointF p)
+		{
+			int column, row = -1;
+			if (n is Table t) t.CellAt(p, out column, out row);
+			return row;
 		}
 
 		private void DrawDragFeedback(Graphics g)

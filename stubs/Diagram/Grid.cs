@@ -37,7 +37,8 @@ namespace MindFusion.FlowChartX
 			}
 		}
 
-		/// <summary>A mark in AnchorColor and AnchorStyle at each end of each shown arrow, where it meets its node.</summary>
+		/// <summary>A mark in AnchorColor and AnchorStyle at each end of each shown arrow, where it meets its node, and one at
+		/// each anchor point of the shown nodes and their rows in the point's colour and MarkStyle (0 circle, 1 rectangle, else cross).</summary>
 		internal void DrawAnchors(Graphics g)
 		{
 			if (!showAnchors) return;
@@ -46,13 +47,19 @@ namespace MindFusion.FlowChartX
 				foreach (Arrow a in arrows)
 				{
 					if (!a.Shown || a.ControlPoints.Count < 2) continue;
-					foreach (PointF p in new[] { a.ControlPoints[0], a.ControlPoints[a.ControlPoints.Count - 1] })
-					{
-						if (anchorStyle == MarkStyle.Circle) g.DrawEllipse(pen, p.X - s, p.Y - s, 2 * s, 2 * s);
-						else if (anchorStyle == MarkStyle.Rectangle) g.DrawRectangle(pen, p.X - s, p.Y - s, 2 * s, 2 * s);
-						else { g.DrawLine(pen, p.X - s, p.Y - s, p.X + s, p.Y + s); g.DrawLine(pen, p.X - s, p.Y + s, p.X + s, p.Y - s); }
-					}
+					foreach (PointF p in new[] { a.ControlPoints[0], a.ControlPoints[a.ControlPoints.Count - 1] }) DrawMark(g, pen, p, s, anchorStyle);
 				}
+			foreach (ChartObject o in objects)
+				if (o is Node n && n.Shown)
+					foreach (var m in n.AnchorMarks())
+						using (var pen = new System.Drawing.Pen(m.Value.Color, PixDoc(2))) DrawMark(g, pen, m.Key, s, (MarkStyle)m.Value.MarkStyle);
+		}
+
+		private static void DrawMark(Graphics g, System.Drawing.Pen pen, PointF p, float s, MarkStyle style)
+		{
+			if (style == MarkStyle.Circle) g.DrawEllipse(pen, p.X - s, p.Y - s, 2 * s, 2 * s);
+			else if (style == MarkStyle.Rectangle) g.DrawRectangle(pen, p.X - s, p.Y - s, 2 * s, 2 * s);
+			else { g.DrawLine(pen, p.X - s, p.Y - s, p.X + s, p.Y + s); g.DrawLine(pen, p.X - s, p.Y + s, p.X + s, p.Y - s); }
 		}
 	}
 }

@@ -124,6 +124,7 @@ namespace MindFusion.FlowChartX
 		public int MarkStyle { get; set; }
 		public object Tag { get; set; }
 		public object Clone() { return MemberwiseClone(); }
+		internal PointF At(RectangleF r) { return new PointF(r.X + r.Width * X / 100, r.Y + r.Height * Y / 100); }
 	}
 
 	public class AnchorPattern

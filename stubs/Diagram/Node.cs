@@ -1,6 +1,7 @@
 // Stand-in for the commercial diagram control that the samples call, written from their calls.
 // ChartObject (the base of everything on the chart) and Node (the base of boxes, tables and control hosts).
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 
@@ -88,7 +89,7 @@ namespace MindFusion.FlowChartX
 		internal override bool Shown { get { return Visible && !hiddenByCollapse; } }
 		internal override RectangleF Bounds { get { return rect; } }
 
-		internal override void OnVisibleChanged() { UpdateArrows(); }
+		internal override void OnVisibleChanged() { UpdateArrows(rect); }
 
 		/// <summary>Moves or resizes the node; its arrows and the objects attached to it follow.</summary>
 		internal void SetRect(RectangleF r)
@@ -96,7 +97,7 @@ namespace MindFusion.FlowChartX
 			RectangleF old = rect;
 			rect = Helper.Normalize(r);
 			OnRectChanged();
-			UpdateArrows();
+			UpdateArrows(old);
 			if (SubordinateGroup != null) SubordinateGroup.MainMoved(old, rect);
 			if (MasterGroup != null) MasterGroup.AttachedMoved(this);
 			Repaint();
@@ -104,10 +105,44 @@ namespace MindFusion.FlowChartX
 
 		internal virtual void OnRectChanged() { }
 
-		internal void UpdateArrows()
+		/// <summary>Lets the node's arrows follow it from its old rectangle (see Arrow.NodeMoved).</summary>
+		internal void UpdateArrows(RectangleF old)
 		{
-			foreach (Arrow a in incoming) a.Route();
-			foreach (Arrow a in outgoing) if (a.Destination != this) a.Route();
+			foreach (Arrow a in incoming) a.NodeMoved(this, old);
+			foreach (Arrow a in outgoing) if (a.Destination != this) a.NodeMoved(this, old);
+		}
+
+		/// <summary>The rectangle that anchor points of an arrow end on the node (or on one of its table rows) are placed in, and their pattern.</summary>
+		internal virtual RectangleF EndArea(int row, out AnchorPattern pattern) { pattern = AnchorPattern; return rect; }
+
+		/// <summary>Where an arrow end on the node (or on a row) goes: the nearest anchor point to 'toward' that allows the
+		/// direction, else on a row the side facing 'toward', else null (the outline decides).</summary>
+		internal PointF? AnchorEnd(int row, bool outgoing, PointF toward)
+		{
+			AnchorPattern pattern;
+			RectangleF r = EndArea(row, out pattern);
+			PointF? best = null;
+			if (pattern != null)
+				foreach (AnchorPoint p in pattern.Points)
+				{
+					PointF q = p.At(r);
+					if ((outgoing ? p.AllowOutgoing : p.AllowIncoming) && (best == null || Helper.Dist(q, toward) < Helper.Dist(best.Value, toward))) best = q;
+				}
+			if (best == null && r != rect) best = new PointF(toward.X < r.X + r.Width / 2 ? r.Left : r.Right, r.Y + r.Height / 2);
+			return best;
+		}
+
+		/// <summary>The anchor points of the node and of its rows, with their places.</summary>
+		internal IEnumerable<KeyValuePair<PointF, AnchorPoint>> AnchorMarks()
+		{
+			int rowCount = this is Table t ? t.RowCount : 0;
+			for (int row = -1; row < rowCount; row++)
+			{
+				AnchorPattern pattern;
+				RectangleF r = EndArea(row, out pattern);
+				if (pattern != null && (row < 0 || r != rect))
+					foreach (AnchorPoint p in pattern.Points) yield return new KeyValuePair<PointF, AnchorPoint>(p.At(r), p);
+			}
 		}
 
 		internal override void Offset(float dx, float dy)

@@ -9,7 +9,8 @@
 //                    <Cells><Cell Column="c" Row="r"> the properties that differ from a new cell </Cell></Cells> </Table>
 //     <ControlHost Id="2" ControlType="assembly-qualified type name"> properties, <Tag/>, <Data> what the
 //                    ControlHostSerializing handler wrote, given back to ControlHostDeserializing </Data> </ControlHost>
-//     <Arrow Id="3" Origin="0" Destination="1"> properties, <ControlPoints>x,y x,y ...</ControlPoints> </Arrow>
+//     <Arrow Id="3" Origin="0" Destination="1" OriginRow="r" DestinationRow="r"> properties (the rows only for ends on table
+//                    rows), <ControlPoints>x,y x,y ...</ControlPoints> </Arrow>
 //   </Objects>
 //   <Groups> <Group Main="0" Visible="False"> <Tag/> <Attach Object="3" Kind="k" Index="i"/> </Group> </Groups>
 // </Diagram>
@@ -183,6 +184,8 @@ namespace MindFusion.FlowChartX
 			{
 				e.SetAttribute("Origin", NodeRef(arrow.Origin));
 				e.SetAttribute("Destination", NodeRef(arrow.Destination));
+				if (arrow.OrgRow >= 0) e.SetAttribute("OriginRow", arrow.OrgRow.ToString(Inv));
+				if (arrow.DstRow >= 0) e.SetAttribute("DestinationRow", arrow.DstRow.ToString(Inv));
 			}
 			var host = o as ControlHost;
 			if (host != null && host.Control != null) e.SetAttribute("ControlType", host.Control.GetType().AssemblyQualifiedName);
@@ -306,14 +309,19 @@ namespace MindFusion.FlowChartX
 					Node org = FindNode(byId, e.GetAttribute("Origin"), outside), dst = FindNode(byId, e.GetAttribute("Destination"), outside);
 					if (org == null || dst == null) continue;
 					var a = new Arrow(fc, org, dst);
+					if (e.HasAttribute("OriginRow")) a.OrgRow = Int(e, "OriginRow");
+					if (e.HasAttribute("DestinationRow")) a.DstRow = Int(e, "DestinationRow");
 					ReadProps(e, a, ArrowProps);
 					if (e["ControlPoints"] != null)
 					{
 						a.ControlPoints.Clear();
-						foreach (string pt in e["ControlPoints"].InnerText.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries))
+						string[] pts = e["ControlPoints"].InnerText.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+						for (int i = 0; i < pts.Length; i++)
 						{
-							string[] xy = pt.Split(',');
-							a.ControlPoints.Add(new PointF(Helper.ParseFloat(xy[0]) + dx, Helper.ParseFloat(xy[1]) + dy));
+							// An end on a node that was not copied stays on it.
+							bool stays = i == 0 && !byId.ContainsKey(e.GetAttribute("Origin")) || i == pts.Length - 1 && !byId.ContainsKey(e.GetAttribute("Destination"));
+							string[] xy = pts[i].Split(',');
+							a.ControlPoints.Add(new PointF(Helper.ParseFloat(xy[0]) + (stays ? 0 : dx), Helper.ParseFloat(xy[1]) + (stays ? 0 : dy)));
 						}
 					}
 					byId[e.GetAttribute("Id")] = o = a;

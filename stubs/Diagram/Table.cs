@@ -235,6 +235,15 @@ namespace MindFusion.FlowChartX
 					{ column = c; row = r; return; }
 		}
 
+		/// <summary>A row's own rectangle and pattern for arrow ends on it, unless the table has a pattern and the row none.</summary>
+		internal override RectangleF EndArea(int row, out AnchorPattern pattern)
+		{
+			RectangleF r = row >= 0 && row < rows.Count && columns.Count > 0 && (rows[row].AnchorPattern != null || AnchorPattern == null) ? CellRect(0, row) : RectangleF.Empty;
+			if (r.IsEmpty) return base.EndArea(row, out pattern);
+			pattern = rows[row].AnchorPattern;
+			return new RectangleF(rect.X, r.Y, rect.Width, r.Height);
+		}
+
 		/// <summary>The up (0) or down (1) scroll button in the caption of a scrollable table.</summary>
 		internal RectangleF ScrollButton(int which)
 		{

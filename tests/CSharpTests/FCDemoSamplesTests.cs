@@ -169,6 +169,13 @@ public class FCDemoSamplesTests : FCDemoFixture
 			Assert.IsTrue(button.Visible);
 		}
 		CollectionAssert.AreEqual(new[] { "Supplier\nDelivers products.", "Inputs: ", "Outputs: products" }, texts);
+
+		// An arrow drawn from its output row to Product's input row joins the rows at their anchor points, the rows' middles.
+		Func<Table, PointF> row0 = t => new PointF(Center(t).X, t.BoundingRect.Y + t.CaptionHeight + t.Rows[0].Height / 2);
+		Table product = fc.Tables[2];
+		UI.Drag(fc, row0(entity), row0(product));
+		PointF[] pts = fc.Arrows[fc.Arrows.Count - 1].ControlPoints.ToArray();
+		Assert.AreEqual(new[] { row0(entity), row0(product) }, new[] { pts[0], pts[pts.Length - 1] });
 	}
 
 	[Test]

@@ -101,9 +101,12 @@ public class SWDesignerTests
 		note.BoundingRect = new RectangleF(60, 10, 25, 15);
 
 		Click(f, "_btnDerive");
-		UI.Drag(fc, Center(cls), Center(ifc));
+		UI.Drag(fc, Center(ifc), Center(cls));
 		Assert.AreEqual(ArrowHead.InheritanceArrow, fc.Arrows[0].ArrowHead);
 		Assert.AreEqual(ArrowStyle.Cascading, fc.Arrows[0].Style);
+		// The tables' anchor pattern: out of the lower interface's bottom middle, into the class's top middle.
+		PointF[] derive = fc.Arrows[0].ControlPoints.ToArray();
+		Assert.AreEqual(new[] { new PointF(25, 47), new PointF(25, 10) }, new[] { derive[0], derive[derive.Length - 1] });
 		Click(f, "_btnLinkNotation");
 		UI.Drag(fc, Center(cls), Center(note));
 		Arrow link = fc.Arrows[1];

@@ -108,6 +108,23 @@ Public Class CopyPasteTests
 		Assert.AreSame(ShapeTemplate.FromId("Actor"), saved.Boxes(0).Shape)
 	End Sub
 
+	' Export pastes the copies 10, 10 further into the hidden chart and import 10, 10 further again: every point of the
+	' straight arrow moves alike.
+	<Test>
+	Public Sub ExportThenImportKeepsAStraightArrowStraight()
+		Dim arrow As Arrow = Draw()
+		arrow.Selected = True
+		ChooseFile("sfd")
+		Press("btnExport")
+		ChooseFile("ofd")
+		Press("btnImport")
+		Dim copy As Arrow = fc.Arrows(1)
+		Assert.AreEqual(4, copy.ControlPoints.Count)
+		For i As Integer = 0 To 3
+			Assert.AreEqual(arrow.ControlPoints(i) + New SizeF(20, 20), copy.ControlPoints(i))
+		Next
+	End Sub
+
 	<Test>
 	Public Sub ImportPastesTheFileOffsetAndSelected()
 		Dim other As New FlowChart()

@@ -34,7 +34,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 		public SizeF Size(int i) { return Nodes[i].BoundingRect.Size; }
 		public PointF Center(int i) { RectangleF r = Nodes[i].BoundingRect; return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2); }
 
-		/// <summary>Moves every node to its new centre (shifted by dx, dy); the arrows follow.</summary>
+		/// <summary>Moves every node to its new centre (shifted by dx, dy) and routes the arrows between them again.</summary>
 		public void Place(double[] x, double[] y, double dx, double dy)
 		{
 			for (int i = 0; i < Nodes.Count; i++)
@@ -42,6 +42,7 @@ namespace MindFusion.FlowChartX.LayoutSystem
 				SizeF s = Size(i);
 				Nodes[i].BoundingRect = new RectangleF((float)(x[i] + dx) - s.Width / 2, (float)(y[i] + dy) - s.Height / 2, s.Width, s.Height);
 			}
+			foreach (Arrow a in Arrows) a.Route();
 		}
 
 		/// <summary>Places in a row, in order: as near the wanted places as the least gaps (offsets from the first) allow,
