@@ -155,8 +155,15 @@ namespace FlowCharter
 		/// </summary>
 		private void LinkLabel_OnLinkClicked(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)
 		{
-			// Opens the address through the shell, so the user's default browser handles it.
-			System.Diagnostics.Process.Start("http://diagramtools.example/");
+			// Opens the address through the shell's default browser; without one the address is shown.
+			try
+			{
+				System.Diagnostics.Process.Start("http://diagramtools.example/");
+			}
+			catch (System.ComponentModel.Win32Exception)
+			{
+				MessageBox.Show(this, "Open http://diagramtools.example/ in a web browser.", "About FlowCharter");
+			}
 		}
 	}
 }

@@ -206,6 +206,13 @@ public class FCDemoTests : FCDemoFixture
 	}
 
 	[Test]
+	public void UngroupShortcutWithNothingSelectedDoesNothing()
+	{
+		Assert.IsNull(fc.ActiveObject);
+		Assert.DoesNotThrow(() => Menu("_menuItemUngroup"));
+	}
+
+	[Test]
 	public void RouteAllJoinsEveryArrowToItsNodesAgain()
 	{
 		Arrow arrow = fc.Arrows[0];

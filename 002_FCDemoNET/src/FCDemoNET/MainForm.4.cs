@@ -21,13 +21,17 @@ namespace FCDemoNET
 			Application.Run(new MainForm());
 		}
 
+		private bool _splitterSnapping = false;
+
 		private void OnSplitterMoved(object sender, System.Windows.Forms.SplitterEventArgs e)
 		{
 			// The second vertical splitter may never go past 87 pixels, so any drag beyond that is
-			// snapped back to 87.
-			if (_vSplitter2.SplitPosition > 87)
+			// snapped back to 87. Setting SplitPosition raises SplitterMoved again, hence the guard.
+			if (_vSplitter2.SplitPosition > 87 && !_splitterSnapping)
 			{
+				_splitterSnapping = true;
 				_vSplitter2.SplitPosition = 87;
+				_splitterSnapping = false;
 			}
 		}
 

@@ -152,7 +152,14 @@ namespace FCDemoNET
 
         private void	OnPurchaseBtn(object sender, System.EventArgs e)
         {
-            System.Diagnostics.Process.Start(_appPath + @"Purchase.htm");
+            try
+            {
+                System.Diagnostics.Process.Start(_appPath + @"Purchase.htm");
+            }
+            catch (System.ComponentModel.Win32Exception)
+            {
+                MessageBox.Show(this, "Open " + _appPath + "Purchase.htm in a web browser.", "Purchase");
+            }
         }
 
         private void OnAnimateBtn(object sender, System.EventArgs e)

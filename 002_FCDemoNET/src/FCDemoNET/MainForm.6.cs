@@ -448,7 +448,7 @@ namespace FCDemoNET
 
 		private void OnUngroup(object sender, System.EventArgs e)
 		{
-			if (_flowChart.ActiveObject.SubordinateGroup == null)
+			if (_flowChart.ActiveObject == null || _flowChart.ActiveObject.SubordinateGroup == null)
 				return;
 
 			_flowChart.DestroyGroup(_flowChart.ActiveObject.SubordinateGroup);
