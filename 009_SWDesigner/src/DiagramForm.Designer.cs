@@ -162,6 +162,7 @@ namespace SWDesigner
 			// 
 			// _fc
 			// 
+			this._fc.AllowInplaceEdit = true;
 			this._fc.ArrowBrush = new MindFusion.FlowChartX.SolidBrush("#FF000000");
 			this._fc.Dock = System.Windows.Forms.DockStyle.Fill;
 			this._fc.Location = new System.Drawing.Point(0, 30);
