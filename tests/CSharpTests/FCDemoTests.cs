@@ -206,6 +206,13 @@ public class FCDemoTests : FCDemoFixture
 	}
 
 	[Test]
+	public void UngroupShortcutWithNothingSelectedDoesNothing()
+	{
+		Assert.IsNull(fc.ActiveObject);
+		Assert.DoesNotThrow(() => Menu("_menuItemUngroup"));
+	}
+
+	[Test]
 	public void ViewTogglesTheOverviewAndTheScalesAndTheRulerMenuSwitchesUnits()
 	{
 		var ruler = Field<Ruler>("_ruler");
