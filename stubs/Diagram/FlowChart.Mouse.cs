@@ -20,6 +20,7 @@ namespace MindFusion.FlowChartX
 		private bool moved;
 		private RectangleF origRect;
 		private Dictionary<Node, RectangleF> moving;
+		private Dictionary<Arrow, PointF[]> movingArrows;
 		private ToolTip toolTip;
 		private string shownTip;
 		private TextBox editBox;
@@ -120,6 +121,12 @@ namespace MindFusion.FlowChartX
 					RectangleF r = kv.Value; r.Offset(dx, dy);
 					kv.Key.SetRect(r);
 				}
+				foreach (var kv in movingArrows)
+				{
+					kv.Key.ControlPoints.Clear();
+					foreach (PointF q in kv.Value) kv.Key.ControlPoints.Add(q);
+					kv.Key.Offset(dx, dy);
+				}
 			}
 			else if (drag == Drag.Resize)
 			{
@@ -134,7 +141,8 @@ namespace MindFusion.FlowChartX
 			Invalidate();
 		}
 
-		/// <summary>Collects what a drag moves: the selected nodes if the dragged node is selected (else just it), less those attached to another moved node.</summary>
+		/// <summary>Collects what a drag moves: the selected nodes if the dragged node is selected (else just it), less those attached to another moved node,
+		/// and the arrows whose two ends move with them, which move whole.</summary>
 		private void StartMove()
 		{
 			moving = new Dictionary<Node, RectangleF>();
@@ -148,6 +156,17 @@ namespace MindFusion.FlowChartX
 					if (g.MainObject is Node m && set.Contains(m)) follows = true;
 				if (!follows) moving[n] = n.rect;
 			}
+			var all = new HashSet<Node>();
+			foreach (Node n in moving.Keys) AddWithAttached(n, all);
+			movingArrows = new Dictionary<Arrow, PointF[]>();
+			foreach (Arrow a in arrows)
+				if (all.Contains(a.Origin) && all.Contains(a.Destination)) movingArrows[a] = a.ControlPoints.ToArray();
+		}
+
+		private static void AddWithAttached(Node n, HashSet<Node> all)
+		{
+			if (!all.Add(n) || n.SubordinateGroup == null) return;
+			foreach (ChartObject o in n.SubordinateGroup.AttachedObjects) if (o is Node m) AddWithAttached(m, all);
 		}
 
 		protected override void OnMouseUp(MouseEventArgs e)

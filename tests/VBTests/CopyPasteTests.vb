@@ -125,6 +125,20 @@ Public Class CopyPasteTests
 		Next
 	End Sub
 
+	' A drag of the selection moves the arrow between two of its boxes whole: every point by the boxes' step.
+	<Test>
+	Public Sub DraggingTheSelectionMovesItsArrowWhole()
+		Dim arrow As Arrow = Draw()
+		Dim before As PointF() = arrow.ControlPoints.ToArray()
+		UI.Drag(fc, New PointF(20, 20), New PointF(40, 60))
+		Dim dx As Single = arrow.Origin.BoundingRect.X - 10, dy As Single = arrow.Origin.BoundingRect.Y - 10
+		Assert.Greater(dy, 30)
+		For i As Integer = 0 To before.Length - 1
+			Assert.AreEqual(before(i).X + dx, arrow.ControlPoints(i).X, 0.01)
+			Assert.AreEqual(before(i).Y + dy, arrow.ControlPoints(i).Y, 0.01)
+		Next
+	End Sub
+
 	<Test>
 	Public Sub ImportPastesTheFileOffsetAndSelected()
 		Dim other As New FlowChart()
