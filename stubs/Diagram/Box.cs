@@ -136,12 +136,7 @@ namespace MindFusion.FlowChartX
 			}
 			RectangleF tr = TextRect();
 			if (Picture != null)
-			{
-				var state = g.Save();
-				using (var path = GetOutline()) g.SetClip(path, CombineMode.Intersect);
-				TextDraw.DrawPicture(g, Picture, PicturePos, rect, fc);
-				g.Restore(state);
-			}
+				using (var path = GetOutline()) TextDraw.DrawPicture(g, Picture, PicturePos, rect, fc, path);
 			if (text.Length > 0)
 				TextDraw.DrawText(g, text, fc.DocFont(Font), TextColor, TextFormat, tr, EnableStyledText);
 			if (CustomDraw == CustomDraw.Additional) fc.RaiseDrawBox(this, g);

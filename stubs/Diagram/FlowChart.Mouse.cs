@@ -354,7 +354,10 @@ namespace MindFusion.FlowChartX
 		protected override void OnMouseWheel(MouseEventArgs e)
 		{
 			base.OnMouseWheel(e);
+			int old = vScroll.Value;
 			ScrollTo(scrollX, scrollY - e.Delta / 120f * ViewSize.Height / Scale / 10);
+			if (vScroll.Value != old)
+				vScroll.RaiseScroll(new ScrollEventArgs(e.Delta > 0 ? ScrollEventType.SmallDecrement : ScrollEventType.SmallIncrement, old, vScroll.Value, ScrollOrientation.VerticalScroll));
 		}
 
 		// Windows offers a dragged Bitmap under DataFormats.Bitmap too; Mono only under its type name.
@@ -428,6 +431,7 @@ namespace MindFusion.FlowChartX
 				else if (edited is Table t) { if (editRow < 0 || editCol < 0) t.Caption = tb.Text; else t[editCol, editRow].Text = tb.Text; }
 				Dirty = true;
 			}
+			if (tb.Focused) Focus();
 			Controls.Remove(tb);
 			tb.Dispose();
 			edited = null;

@@ -19,7 +19,7 @@ namespace MindFusion.FlowChartX
 		private readonly GroupCollection groups = new GroupCollection();
 		private readonly Selection selection;
 		private readonly System.Windows.Forms.HScrollBar hScroll = new System.Windows.Forms.HScrollBar();
-		private readonly System.Windows.Forms.VScrollBar vScroll = new System.Windows.Forms.VScrollBar();
+		private readonly VBar vScroll = new VBar();
 		private RectangleF docExtents = new RectangleF(0, 0, 210, 297);
 		private float zoom = 100, scrollX, scrollY, dpi = 96;
 		private GraphicsUnit unit = GraphicsUnit.Millimeter;
@@ -465,6 +465,9 @@ namespace MindFusion.FlowChartX
 			bar.SmallChange = Math.Max(1, view / 10);
 			bar.Value = Math.Max(0, Math.Min(value, Math.Max(0, total - view + 1)));
 		}
+
+		/// <summary>The vertical bar, whose Scroll event a scroll by the mouse wheel raises too.</summary>
+		private class VBar : System.Windows.Forms.VScrollBar { internal void RaiseScroll(ScrollEventArgs e) { OnScroll(e); } }
 
 		internal void KeepScrollBarsOnTop() { hScroll.BringToFront(); vScroll.BringToFront(); }
 

@@ -42,6 +42,8 @@ namespace MindFusion.FlowChartX
 		}
 
 		internal void Repaint() { if (fc != null) fc.Invalidate(); }
+		/// <summary>A change made from code: marks the chart changed, as a change by mouse does, and repaints.</summary>
+		internal void Changed() { if (fc != null) fc.Dirty = true; Repaint(); }
 		internal virtual void OnVisibleChanged() { }
 		/// <summary>Visible and not hidden by a collapsed branch.</summary>
 		internal virtual bool Shown { get { return visible; } }
@@ -64,7 +66,7 @@ namespace MindFusion.FlowChartX
 		public virtual RectangleF BoundingRect
 		{
 			get { return rect; }
-			set { SetRect(value); }
+			set { SetRect(value); Changed(); }
 		}
 
 		public ArrowCollection IncomingArrows { get { return incoming; } }
@@ -192,17 +194,24 @@ namespace MindFusion.FlowChartX
 			return t >= 0 && t <= 1 && u >= 0 && u <= 1;
 		}
 
-		/// <summary>Draws selection handles over the node.</summary>
+		/// <summary>Draws selection handles over the node, and the frame of its handles style: hatched for the hatch
+		/// styles (their move handle), dashed for the other frame styles and wherever no resize handle is drawn.</summary>
 		internal void DrawHandles(Graphics g, float size, Color color)
 		{
 			RectangleF r = rect;
 			using (var pen = new System.Drawing.Pen(Color.Black, 0))
 			using (var br = new System.Drawing.SolidBrush(Locked ? Color.Gray : color))
 			{
-				if (HandlesStyle == HandlesStyle.DashFrame || HandlesStyle == HandlesStyle.HatchFrame || HandlesStyle == HandlesStyle.Thick)
+				if (HandlesStyle == HandlesStyle.HatchFrame || HandlesStyle == HandlesStyle.HatchHandles ||
+					HandlesStyle == HandlesStyle.HatchHandles2 || HandlesStyle == HandlesStyle.HatchHandles3)
+					using (var hb = new System.Drawing.Drawing2D.HatchBrush(HatchStyle.Percent50, Color.Black, Color.Transparent))
+					using (var hpen = new System.Drawing.Pen(hb, size / 2)) g.DrawRectangle(hpen, r.X, r.Y, r.Width, r.Height);
+				else if (HandlesStyle == HandlesStyle.DashFrame || HandlesStyle == HandlesStyle.Thick ||
+					((EnabledHandles & (Handles)0xFF) == 0 && !fc.ShowDisabledHandles))
 				{
+					// Just outside the node, so that its own frame does not hide it.
 					pen.DashStyle = DashStyle.Dash;
-					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
+					g.DrawRectangle(pen, r.X - size / 2, r.Y - size / 2, r.Width + size, r.Height + size);
 				}
 				PointF[] hp = HandlePoints();
 				for (int i = 0; i < hp.Length; i++)

@@ -20,7 +20,7 @@ namespace MindFusion.FlowChartX
 			if (format != null) c.format = (StringFormat)format.Clone();
 			return c;
 		}
-		public string Text { get { return text; } set { text = value ?? ""; table.Repaint(); } }
+		public string Text { get { return text; } set { text = value ?? ""; table.Changed(); } }
 		public Image Picture { get; set; }
 		public ImageAlign PicturePos { get; set; } = ImageAlign.Fit;
 		public int ColumnSpan { get; set; } = 1;
@@ -170,12 +170,12 @@ namespace MindFusion.FlowChartX
 
 		/// <summary>Adds a row at the end and returns its index.</summary>
 		public int AddRow() { InsertRowAt(rows.Count); Repaint(); return rows.Count - 1; }
-		public void InsertRow(int index) { InsertRowAt(Math.Max(0, Math.Min(index, rows.Count))); Repaint(); }
+		public void InsertRow(int index) { InsertRowAt(Math.Max(0, Math.Min(index, rows.Count))); Changed(); }
 		public void DeleteRow(int index)
 		{
 			rows.RemoveAt(index); cells.RemoveAt(index);
 			if (scrollRow >= rows.Count) scrollRow = Math.Max(0, rows.Count - 1);
-			Repaint();
+			Changed();
 		}
 
 		/// <summary>Column widths as drawn: AutoWidth and AutoGrow columns share what the other columns leave of the
@@ -275,7 +275,7 @@ namespace MindFusion.FlowChartX
 			{
 				if (Brush != null && !fc.noInterior) using (var br = Brush.CreateGdiBrush(rect)) g.FillPath(br, path);
 				var state = g.Save();
-				g.SetClip(path, CombineMode.Intersect);
+				Helper.ClipTo(g, path, rect, fc.PixDoc(1));
 				// Caption.
 				var cap = new RectangleF(rect.X, rect.Y, rect.Width, Math.Min(CaptionHeight, rect.Height));
 				if (CaptionHeight > 0)
@@ -323,6 +323,8 @@ namespace MindFusion.FlowChartX
 			RectangleF tr = cr;
 			if (cell.Picture != null)
 			{
+				var state = g.Save();
+				g.IntersectClip(RectangleF.Inflate(cr, fc.PixDoc(1), fc.PixDoc(1)));
 				RectangleF pr = cr;
 				if (cell.PicturePos == ImageAlign.ImageBefore)
 				{
@@ -331,6 +333,7 @@ namespace MindFusion.FlowChartX
 					TextDraw.DrawPicture(g, cell.Picture, ImageAlign.Fit, pr, fc);
 				}
 				else TextDraw.DrawPicture(g, cell.Picture, cell.PicturePos, pr, fc);
+				g.Restore(state);
 			}
 			tr.Inflate(-0.5f, 0);
 			TextDraw.DrawText(g, header ? "<b>" + cell.Text + "</b>" : cell.Text, font, cell.TextColor, cell.TextFormat, tr, true);

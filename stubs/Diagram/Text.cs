@@ -3,6 +3,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Drawing.Drawing2D;
 using System.Text.RegularExpressions;
 
 namespace MindFusion.FlowChartX
@@ -119,8 +120,9 @@ namespace MindFusion.FlowChartX
 			measure.Dispose();
 		}
 
-		/// <summary>Draws an image in the rectangle placed as 'pos' says; the image keeps its pixel size unless fitted or stretched.</summary>
-		public static void DrawPicture(Graphics g, Image img, ImageAlign pos, RectangleF r, FlowChart fc)
+		/// <summary>Draws an image in the rectangle placed as 'pos' says; the image keeps its pixel size unless fitted or stretched.
+		/// Given an outline, only what lies inside it is drawn.</summary>
+		public static void DrawPicture(Graphics g, Image img, ImageAlign pos, RectangleF r, FlowChart fc, GraphicsPath outline = null)
 		{
 			SizeF s = fc.PixelsToDoc(img.Width, img.Height);
 			RectangleF d;
@@ -134,6 +136,7 @@ namespace MindFusion.FlowChartX
 						break;
 					}
 				case ImageAlign.Tile:
+					if (outline != null) { d = new RectangleF(r.Location, s); break; }
 					for (float y = r.Y; y < r.Bottom; y += s.Height)
 						for (float x = r.X; x < r.Right; x += s.Width) g.DrawImage(img, x, y, s.Width, s.Height);
 					return;
@@ -155,7 +158,14 @@ namespace MindFusion.FlowChartX
 						break;
 					}
 			}
-			g.DrawImage(img, d);
+			if (outline == null) { g.DrawImage(img, d); return; }
+			// A brush of the image fills the outline: Mono clips to a path only in whole document units.
+			using (var tb = new TextureBrush(img, pos == ImageAlign.Tile ? WrapMode.Tile : WrapMode.Clamp))
+			{
+				tb.TranslateTransform(d.X, d.Y);
+				tb.ScaleTransform(d.Width / img.Width, d.Height / img.Height);
+				g.FillPath(tb, outline);
+			}
 		}
 	}
 }

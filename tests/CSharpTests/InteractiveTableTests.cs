@@ -83,8 +83,8 @@ public class InteractiveTableTests
 		Assert.That(combo.Visible, Is.False);
 
 		UI.Click(fc, CellCenter(t, 1));
-		typeof(ScrollBar).GetMethod("OnScroll", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-			.Invoke(fc.VScrollBar, new object[] { new ScrollEventArgs(ScrollEventType.SmallIncrement, 1) });
+		typeof(Control).GetMethod("OnMouseWheel", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+			.Invoke(fc, new object[] { new MouseEventArgs(MouseButtons.None, 0, 10, 10, -120) });
 		Assert.That(combo.Visible, Is.False);
 	}
 }
