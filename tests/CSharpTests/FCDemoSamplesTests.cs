@@ -170,10 +170,11 @@ public class FCDemoSamplesTests : FCDemoFixture
 		}
 		CollectionAssert.AreEqual(new[] { "Supplier\nDelivers products.", "Inputs: ", "Outputs: products" }, texts);
 
-		// An arrow drawn from its output row to Product's input row joins the rows at their anchor points, the rows' middles.
+		// An arrow drawn from its output row to Product's input row, off their middles, joins the rows at their anchor points, the rows' middles.
 		Func<Table, PointF> row0 = t => new PointF(Center(t).X, t.BoundingRect.Y + t.CaptionHeight + t.Rows[0].Height / 2);
 		Table product = fc.Tables[2];
-		UI.Drag(fc, row0(entity), row0(product));
+		SizeF off = new SizeF(entity.BoundingRect.Width / 4, entity.Rows[0].Height / 4);
+		UI.Drag(fc, row0(entity) - off, row0(product) + off);
 		PointF[] pts = fc.Arrows[fc.Arrows.Count - 1].ControlPoints.ToArray();
 		Assert.AreEqual(new[] { row0(entity), row0(product) }, new[] { pts[0], pts[pts.Length - 1] });
 	}
