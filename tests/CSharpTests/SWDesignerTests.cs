@@ -106,7 +106,8 @@ public class SWDesignerTests
 		Assert.AreEqual(ArrowStyle.Cascading, fc.Arrows[0].Style);
 		// The tables' anchor pattern: out of the lower interface's bottom middle, into the class's top middle.
 		PointF[] derive = fc.Arrows[0].ControlPoints.ToArray();
-		Assert.AreEqual(new[] { new PointF(25, 47), new PointF(25, 10) }, new[] { derive[0], derive[derive.Length - 1] });
+		RectangleF a = ifc.BoundingRect, b = cls.BoundingRect;
+		Assert.AreEqual(new[] { new PointF(a.X + a.Width / 2, a.Bottom), new PointF(b.X + b.Width / 2, b.Y) }, new[] { derive[0], derive[derive.Length - 1] });
 		Click(f, "_btnLinkNotation");
 		UI.Drag(fc, Center(cls), Center(note));
 		Arrow link = fc.Arrows[1];
