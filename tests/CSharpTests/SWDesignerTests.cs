@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using Path = System.IO.Path;
 using System.Windows.Forms;
 using MindFusion.FlowChartX;
@@ -140,6 +141,21 @@ public class SWDesignerTests
 		Click(f, "_btnDelete");
 		Assert.AreEqual(2, fc.Tables.Count);
 		Assert.AreEqual(0, fc.Arrows.Count);
+	}
+
+	[Test]
+	public void RenameClassInPlace()
+	{
+		NewProject();
+		DiagramForm f = AddDiagram("Main");
+		FlowChart fc = UI.Field<FlowChart>(f, "_fc");
+		Click(f, "_btnNewClass");
+		Table cls = fc.Tables[0];
+		UI.Click(fc, new PointF(cls.BoundingRect.X + 5, cls.BoundingRect.Y + 1), MouseButtons.Left, 2);
+		TextBox edit = fc.Controls.OfType<TextBox>().Single();
+		edit.Text = "Shape";
+		UI.Call(edit, "OnKeyDown", new KeyEventArgs(Keys.Enter));
+		Assert.AreEqual("Shape", cls.Caption);
 	}
 
 	[Test]

@@ -32,11 +32,11 @@ public static class UI
 		typeof(Control).GetMethod(what, All).Invoke(c, new object[] { new MouseEventArgs(button, clicks, p.X, p.Y, 0) });
 	}
 
-	public static void Click(FlowChart fc, PointF doc, MouseButtons button = MouseButtons.Left)
+	public static void Click(FlowChart fc, PointF doc, MouseButtons button = MouseButtons.Left, int clicks = 1)
 	{
 		Point p = fc.DocToClient(doc);
-		Send(fc, "OnMouseDown", button, p);
-		Send(fc, "OnMouseUp", button, p);
+		Send(fc, "OnMouseDown", button, p, clicks);
+		Send(fc, "OnMouseUp", button, p, clicks);
 		Application.DoEvents();
 	}
 
