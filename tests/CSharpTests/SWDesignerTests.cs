@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using Path = System.IO.Path;
 using System.Windows.Forms;
 using MindFusion.FlowChartX;
@@ -106,7 +107,8 @@ public class SWDesignerTests
 		Assert.AreEqual(ArrowStyle.Cascading, fc.Arrows[0].Style);
 		// The tables' anchor pattern: out of the lower interface's bottom middle, into the class's top middle.
 		PointF[] derive = fc.Arrows[0].ControlPoints.ToArray();
-		Assert.AreEqual(new[] { new PointF(25, 47), new PointF(25, 10) }, new[] { derive[0], derive[derive.Length - 1] });
+		RectangleF a = ifc.BoundingRect, b = cls.BoundingRect;
+		Assert.AreEqual(new[] { new PointF(a.X + a.Width / 2, a.Bottom), new PointF(b.X + b.Width / 2, b.Y) }, new[] { derive[0], derive[derive.Length - 1] });
 		Click(f, "_btnLinkNotation");
 		UI.Drag(fc, Center(cls), Center(note));
 		Arrow link = fc.Arrows[1];
@@ -139,6 +141,21 @@ public class SWDesignerTests
 		Click(f, "_btnDelete");
 		Assert.AreEqual(2, fc.Tables.Count);
 		Assert.AreEqual(0, fc.Arrows.Count);
+	}
+
+	[Test]
+	public void RenameClassInPlace()
+	{
+		NewProject();
+		DiagramForm f = AddDiagram("Main");
+		FlowChart fc = UI.Field<FlowChart>(f, "_fc");
+		Click(f, "_btnNewClass");
+		Table cls = fc.Tables[0];
+		UI.Click(fc, new PointF(cls.BoundingRect.X + 5, cls.BoundingRect.Y + 1), MouseButtons.Left, 2);
+		TextBox edit = fc.Controls.OfType<TextBox>().Single();
+		edit.Text = "Shape";
+		UI.Call(edit, "OnKeyDown", new KeyEventArgs(Keys.Enter));
+		Assert.AreEqual("Shape", cls.Caption);
 	}
 
 	[Test]
