@@ -156,6 +156,8 @@ public class SWDesignerTests
 		edit.Text = "Shape";
 		UI.Call(edit, "OnKeyDown", new KeyEventArgs(Keys.Enter));
 		Assert.AreEqual("Shape", cls.Caption);
+		// The chart has the focus again, so the menu's shortcuts work.
+		Assert.IsTrue(fc.Focused);
 	}
 
 	[Test]
@@ -182,6 +184,11 @@ public class SWDesignerTests
 		fc = UI.Field<FlowChart>(main.ActiveMdiChild, "_fc");
 		Assert.AreEqual(2, fc.Tables.Count);
 		Assert.AreEqual(1, fc.Arrows.Count);
+		// A row command changes the reopened table from code, and Save writes it.
+		string saved = File.ReadAllText("Demo/Main.cdg");
+		RowMenu((DiagramForm)main.ActiveMdiChild, new PointF(fc.Tables[0].BoundingRect.X + 5, fc.Tables[0].BoundingRect.Y + 1), "_menuInsert");
+		Menu("_menuSave_Click");
+		Assert.AreNotEqual(saved, File.ReadAllText("Demo/Main.cdg"));
 
 		Answer("_tbName", "Core");
 		Menu("_cmenuRename_Click");
