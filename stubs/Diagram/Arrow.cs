@@ -132,9 +132,11 @@ namespace MindFusion.FlowChartX
 		}
 
 		/// <summary>The node moved or resized from 'from': while the chart re-routes arrows (RouteArrows, DynamicArrows), and for
-		/// loops and perpendicular arrows, the arrow is routed again; otherwise its ends on the node follow it and the other points stay.</summary>
+		/// loops and perpendicular arrows, the arrow is routed again; otherwise its ends on the node follow it and the other points stay.
+		/// An arrow that a drag moves whole is left to the drag.</summary>
 		internal void NodeMoved(Node n, RectangleF from)
 		{
+			if (fc?.movingArrows != null && fc.movingArrows.ContainsKey(this)) return;
 			if (fc == null || fc.RouteArrows || fc.DynamicArrows || Origin == Destination || style == ArrowStyle.Cascading || points.Count < 2) { Route(); return; }
 			if (Origin == n) points[0] = Follow(points[0], from, n.rect);
 			if (Destination == n) points[points.Count - 1] = Follow(points[points.Count - 1], from, n.rect);

@@ -20,7 +20,7 @@ namespace MindFusion.FlowChartX
 		private bool moved;
 		private RectangleF origRect;
 		private Dictionary<Node, RectangleF> moving;
-		private Dictionary<Arrow, PointF[]> movingArrows;
+		internal Dictionary<Arrow, PointF[]> movingArrows;
 		private ToolTip toolTip;
 		private string shownTip;
 		private TextBox editBox;
@@ -64,7 +64,7 @@ namespace MindFusion.FlowChartX
 			if (!Focused) Focus();
 			downClient = e.Location;
 			downDoc = curDoc = ClientToDoc(e.Location);
-			dragButton = e.Button; moved = false; downObj = null; moving = null;
+			dragButton = e.Button; moved = false; downObj = null; moving = null; movingArrows = null;
 			dblClicks = e.Clicks;
 			drag = Drag.Click;
 			PointF p = downDoc;
@@ -197,7 +197,7 @@ namespace MindFusion.FlowChartX
 							if (o.Shown && r.Contains(o.Bounds)) selection.AddObject(o);
 						break;
 				}
-			moving = null;
+			moving = null; movingArrows = null;
 			Invalidate();
 		}
 
