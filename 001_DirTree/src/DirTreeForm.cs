@@ -311,14 +311,22 @@ namespace DirTree
 				// The root box has no Tag, so nothing is created under it.
 				if (par != null)
 				{
-					par.CreateSubdirectory(
+					try
+					{
+						par.CreateSubdirectory(
                           frmName.name.Text);
+					}
+					catch (Exception ex)
+					{
+						MessageBox.Show(ex.Message);
+					}
 					// The whole tree is rebuilt from disk, so expanded or collapsed state is not
 					// kept.
 					fc.ClearAll();
 					buildTree();
 				}
 			}
+			frmName.Dispose();
 		}
 
 		private void miDelete_Click(
