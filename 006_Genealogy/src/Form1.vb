@@ -88,7 +88,7 @@ Public Class Form1
         If p.Photo IsNot Nothing Then
             Dim m As New MemoryStream
             p.Photo.Save(m, System.Drawing.Imaging.ImageFormat.Jpeg)
-            buffer = m.GetBuffer
+            buffer = m.ToArray
         End If
 
         ' The row is inserted even when the dialog is cancelled, with the defaults set above.
@@ -179,7 +179,7 @@ Public Class Form1
         If p.Photo IsNot Nothing Then
             Dim m As New MemoryStream
             p.Photo.Save(m, System.Drawing.Imaging.ImageFormat.Jpeg)
-            buffer = m.GetBuffer
+            buffer = m.ToArray
         End If
 
         ' FindByID depends on the ID that RowUpdated copied in at insert. The row is rewritten
