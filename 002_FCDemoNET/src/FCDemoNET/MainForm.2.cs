@@ -26,7 +26,7 @@ namespace FCDemoNET
 			if (parent != null)
 				_flowChart.CreateArrow( parent, box );
 			int n = 100;
-			if (info.Attributes != FileAttributes.System)
+			if ((info.Attributes & FileAttributes.System) == 0)
 				foreach (DirectoryInfo dir in info.GetDirectories())
 				{
 					// At most 100 subfolders are expanded per folder.
