@@ -329,6 +329,12 @@ public class FCDemoSamplesTests : FCDemoFixture
 		Assert.IsTrue(records.All(r => r.PhotoAlbum == r.Host.Control && ((ControlHost)r.Host.MasterGroup.MainObject).Control == r));
 		Assert.AreEqual(new Size(48, 36), records[0].PhotoAlbum.Pages[0].Image.Size);
 		Assert.IsTrue(records[2].Host.Visible && UI.Field<CheckBox>(records[2], "_albumCheck").Checked);
+
+		// Removing the shown first page shows the page that took its place.
+		var photos = records[0].PhotoAlbum;
+		photos.CurrentPage = 0;
+		photos.Pages.Remove(photos.Pages[0]);
+		Assert.AreEqual(0, photos.CurrentPage);
 	}
 
 	[Test]

@@ -56,7 +56,13 @@ namespace MindFusion.Controls
 			// if the removed page was before the current page, update the current 
 			// page position
 			if (e.Position <= _currentPage)
+			{
 				CurrentPage -= 1;
+				// the removed page was the first and current one: the page that took its
+				// place becomes current (none when the album is now empty)
+				if (_currentPage == -1)
+					CurrentPage = 0;
+			}
 		}
 
 		void OnPagesCleared(object sender, EventArgs e)
