@@ -53,6 +53,9 @@ namespace MindFusion.Controls
 
 		void OnPageRemoved(object sender, PageEventArgs e)
 		{
+			// unsubscribe from the page changed event
+			e.Page.Changed -= new PageChanged(OnPageChanged);
+
 			// if the removed page was before the current page, update the current 
 			// page position
 			if (e.Position <= _currentPage)
