@@ -282,9 +282,11 @@ namespace MindFusion.Controls
 				text = "- " + i.ToString() + " -";
 				g.DrawString(text, Font, brush, pageNumRect, sf);
 
+				sf.Dispose();
 				brush.Dispose();
 				pen.Dispose();
 			}
+			transparent.Dispose();
 			
 			g.EndContainer(container);
 		}
