@@ -385,8 +385,9 @@ namespace FCDemoNET
 			if ((sel = _methodList.SelectedIndex) >= 0)
 			{
 				_methodList.Items.RemoveAt(_methodList.SelectedIndex);
-				if (sel < _methodList.SelectedIndex)
-					_methodList.SelectedIndex = sel;
+				// Selecting the row that took its place (the new last row when the last was
+				// deleted) copies its text into the edit box.
+				_methodList.SelectedIndex = Math.Min(sel, _methodList.Items.Count - 1);
 			}
 		}
 
@@ -438,8 +439,7 @@ namespace FCDemoNET
 			if ((sel = _propertyList.SelectedIndex) >= 0)
 			{
 				_propertyList.Items.RemoveAt(_propertyList.SelectedIndex);
-				if (sel < _propertyList.SelectedIndex)
-					_propertyList.SelectedIndex = sel;
+				_propertyList.SelectedIndex = Math.Min(sel, _propertyList.Items.Count - 1);
 			}
 		}
 
