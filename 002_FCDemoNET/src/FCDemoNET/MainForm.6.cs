@@ -248,6 +248,8 @@ namespace FCDemoNET
 				if (host != null)
 					host.Control = ctrl;
 			}
+			// Disposed only now that it holds none of the diagram's controls.
+			form.Dispose();
 		}
 
 		private string GenerateAlbumTag()
