@@ -53,10 +53,19 @@ namespace MindFusion.Controls
 
 		void OnPageRemoved(object sender, PageEventArgs e)
 		{
+			// unsubscribe from the page changed event
+			e.Page.Changed -= new PageChanged(OnPageChanged);
+
 			// if the removed page was before the current page, update the current 
 			// page position
 			if (e.Position <= _currentPage)
+			{
 				CurrentPage -= 1;
+				// the removed page was the first and current one: the page that took its
+				// place becomes current (none when the album is now empty)
+				if (_currentPage == -1)
+					CurrentPage = 0;
+			}
 		}
 
 		void OnPagesCleared(object sender, EventArgs e)
@@ -273,9 +282,11 @@ namespace MindFusion.Controls
 				text = "- " + i.ToString() + " -";
 				g.DrawString(text, Font, brush, pageNumRect, sf);
 
+				sf.Dispose();
 				brush.Dispose();
 				pen.Dispose();
 			}
+			transparent.Dispose();
 			
 			g.EndContainer(container);
 		}
