@@ -40,16 +40,22 @@ namespace SWDesigner
 			// the system ANSI code page.
 			string filename = folder + _id + ".cdg";
 			XmlWriter writer = new XmlTextWriter(filename, Encoding.Default);
-			writer.WriteStartDocument(true);
+			try
+			{
+				writer.WriteStartDocument(true);
 			
-			writer.WriteStartElement("Diagram");
+				writer.WriteStartElement("Diagram");
 
-			writer.WriteElementString("Name", _name);
-			writer.WriteElementString("Image", _diagData);
+				writer.WriteElementString("Name", _name);
+				writer.WriteElementString("Image", _diagData);
 			
-			writer.WriteEndElement();
-			writer.WriteEndDocument();
-			writer.Close();
+				writer.WriteEndElement();
+				writer.WriteEndDocument();
+			}
+			finally
+			{
+				writer.Close();
+			}
 			return true;
 		}
 
@@ -70,27 +76,37 @@ namespace SWDesigner
 			// A null resolver stops the reader from fetching any external resource the file refers
 			// to.
 			reader.XmlResolver = null;
-			while(reader.Read())
+			try
 			{
-				switch(reader.Name)
+				while(reader.Read())
 				{
-					case "Name":
-						// Steps onto the element's text node for the value, then onto the end tag.
-						reader.Read();
-						// Fields are set directly rather than through the properties, so loading
-						// raises no Changed event.
-						_name = reader.Value;
-						reader.Read();
-						break;
+					switch(reader.Name)
+					{
+						case "Name":
+							// An empty name is written as <Name />, which has no text node or end tag
+							// to step over.
+							if(reader.IsEmptyElement)
+								break;
+							// Steps onto the element's text node for the value, then onto the end tag.
+							reader.Read();
+							// Fields are set directly rather than through the properties, so loading
+							// raises no Changed event.
+							_name = reader.Value;
+							reader.Read();
+							break;
 
-					case "Image":
-						reader.Read();
-						_diagData = reader.Value;
-						reader.Read();
-						break;
+						case "Image":
+							reader.Read();
+							_diagData = reader.Value;
+							reader.Read();
+							break;
+					}
 				}
 			}
-			reader.Close();
+			finally
+			{
+				reader.Close();
+			}
 			return true;
 		}
 

@@ -193,6 +193,16 @@ public class SWDesignerTests
 		Answer("_tbName", "Core");
 		Menu("_cmenuRename_Click");
 		Assert.AreEqual("Class diagram - [Core]", main.ActiveMdiChild.Text);
+		// An empty name is saved as an empty element, and the chart still loads after it.
+		Answer("_tbName", "");
+		Menu("_cmenuRename_Click");
+		Menu("_menuSave_Click");
+		Menu("_menuClose_Click");
+		UI.OnDialog(d => d.AcceptButton.PerformClick());
+		Menu("_menuOpen_Click");
+		tv.SelectedNode = tv.Nodes[0].Nodes[0];
+		UI.Call(main, "_tvProject_KeyDown", tv, new KeyEventArgs(Keys.Enter));
+		Assert.AreEqual(2, UI.Field<FlowChart>(main.ActiveMdiChild, "_fc").Tables.Count);
 		Press("Yes");
 		Menu("_menuDelete_Click");
 		Assert.AreEqual(0, tv.Nodes[0].Nodes.Count + main.MdiChildren.Length);
