@@ -312,7 +312,9 @@ namespace SWDesigner
 			CreateProjectDialog d = new CreateProjectDialog();
 			if(d.ShowDialog(this) == DialogResult.OK)
 			{
-				CloseProject();
+				// Cancel at the save prompt keeps the current project.
+				if(CloseProject() == false)
+					return;
 				_project = new Project();
 				// The folder name drops Path.InvalidPathChars from the title, while the title
 				// itself is kept as typed. For example, "A|B" gives Projects\AB\. Create only
@@ -326,7 +328,8 @@ namespace SWDesigner
 			_dlgOpen.InitialDirectory = ProjectFolder;
 			if(_dlgOpen.ShowDialog(this) == DialogResult.OK)
 			{
-				CloseProject();
+				if(CloseProject() == false)
+					return;
 				_project = new Project();
 				// Only the chosen file's folder is used. Load always reads Project.cdp in that
 				// folder.

@@ -88,6 +88,26 @@ public class SWDesignerTests
 	}
 
 	[Test]
+	public void CancelAtSavePromptKeepsProject()
+	{
+		Project p = NewProject();
+		DiagramForm f = AddDiagram("Main");
+		Menu("_menuSave_Click");
+		Click(f, "_btnNewClass");
+		TreeView tv = UI.Field<TreeView>(main, "_tvProject");
+		UI.Field<OpenFileDialog>(main, "_dlgOpen").FileName = Path.GetFullPath("Demo/Project.cdp");
+		// The save prompt opens after the dialog has closed; Cancel there keeps the project.
+		UI.OnDialog(d => { d.FormClosed += delegate { Press("Cancel"); }; d.AcceptButton.PerformClick(); });
+		Menu("_menuOpen_Click");
+		Assert.AreSame(p, UI.Field<Project>(main, "_project"));
+		Assert.AreEqual(1, tv.Nodes[0].Nodes.Count);
+		UI.OnDialog(d => { UI.Field<TextBox>(d, "_tbTitle").Text = "Other"; d.FormClosed += delegate { Press("Cancel"); }; ((Button)d.AcceptButton).PerformClick(); });
+		Menu("_menuNew_Click");
+		Assert.AreSame(p, UI.Field<Project>(main, "_project"));
+		Assert.IsTrue(p.IsModified);
+	}
+
+	[Test]
 	public void EditClassDiagram()
 	{
 		NewProject();
