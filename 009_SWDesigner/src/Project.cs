@@ -69,23 +69,29 @@ namespace SWDesigner
 
 			// save project file
 			XmlWriter writer = new XmlTextWriter(_folder + "Project.cdp", Encoding.Default);
-			writer.WriteStartDocument(true);
+			try
+			{
+				writer.WriteStartDocument(true);
 			
-			writer.WriteStartElement("Project");
+				writer.WriteStartElement("Project");
 			
-			// Layout: <Project Version="1"><Diagrams Count="n"><Diagram
-			// Id="..."/>...</Diagrams></Project>.
-			writer.WriteAttributeString("Version", FileFormatVersion.ToString());
-			SaveDiagrams(writer);
+				// Layout: <Project Version="1"><Diagrams Count="n"><Diagram
+				// Id="..."/>...</Diagrams></Project>.
+				writer.WriteAttributeString("Version", FileFormatVersion.ToString());
+				SaveDiagrams(writer);
 
-			writer.WriteEndElement();
+				writer.WriteEndElement();
 
-			writer.WriteEndDocument();
-			writer.Close();
+				writer.WriteEndDocument();
+			}
+			finally
+			{
+				writer.Close();
+			}
 			
 			_modified = false;
 			// Both outcomes return a result that the callers shown ignore.
-			return false;
+			return true;
 		}
 
 		/// <summary>
@@ -125,18 +131,24 @@ namespace SWDesigner
 			_filesToDelete.Clear();
 			XmlTextReader reader = new XmlTextReader(filename);
 			reader.XmlResolver = null;
-			while(reader.Read())
+			try
 			{
-				if(reader.NodeType == XmlNodeType.XmlDeclaration)
-					continue;
-				switch(reader.Name)
+				while(reader.Read())
 				{
-					case "Diagrams":
-						LoadDiagrams(reader);
-						break;
+					if(reader.NodeType == XmlNodeType.XmlDeclaration)
+						continue;
+					switch(reader.Name)
+					{
+						case "Diagrams":
+							LoadDiagrams(reader);
+							break;
+					}
 				}
 			}
-			reader.Close();
+			finally
+			{
+				reader.Close();
+			}
 			return true;
 		}
 
