@@ -316,9 +316,9 @@ namespace SWDesigner
 				if(CloseProject() == false)
 					return;
 				_project = new Project();
-				// The folder name drops Path.InvalidPathChars from the title, while the title
-				// itself is kept as typed. For example, "A|B" gives Projects\AB\. Create only
-				// records this; nothing is written until Save.
+				// The folder name drops the characters a file name cannot hold from the title,
+				// while the title itself is kept as typed. For example, "A/B" gives Projects\AB\.
+				// Create only records this; nothing is written until Save.
 				_project.Create(ProjectFolder + Tools.FixFileName(d.ProjectTitle) + Path.DirectorySeparatorChar, d.ProjectTitle);
 			}
 		}
@@ -383,7 +383,7 @@ namespace SWDesigner
 			if(d.ShowDialog(this) == DialogResult.OK)
 			{
 				// create unique name
-				string diagName = d.DiagramName;
+				string diagName = Tools.FixFileName(d.DiagramName);
 				int dCnt = 0;
 				bool nameexists;
 				do
@@ -401,7 +401,7 @@ namespace SWDesigner
 						break;
 
 					// Suffixes start at 0. If "Main" and "Main0" exist, the Id becomes "Main1".
-					diagName = d.DiagramName + dCnt.ToString();
+					diagName = Tools.FixFileName(d.DiagramName) + dCnt.ToString();
 					dCnt++;
 				}while(nameexists == true);
 

@@ -19,8 +19,10 @@ namespace SWDesigner
 			string str = name;
 			int last;
 			// Removes one offending character per pass until none remain. "a<b>c" gives "abc"; an
-			// all-invalid or empty name gives "".
-			while((last = str.IndexOfAny(Path.InvalidPathChars)) != -1)
+			// all-invalid or empty name gives "". Backslash is added because under Mono with
+			// MONO_IOMAP it separates folders too.
+			char[] invalid = (new string(Path.GetInvalidFileNameChars()) + "\\").ToCharArray();
+			while((last = str.IndexOfAny(invalid)) != -1)
 			{
 				str = str.Remove(last, 1);
 			}

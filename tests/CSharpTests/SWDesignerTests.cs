@@ -85,6 +85,10 @@ public class SWDesignerTests
 		Assert.AreEqual(2, main.MdiChildren.Length);
 		Assert.AreEqual(new[] { "Main", "Main0" }, Array.ConvertAll(p.Diagrams, d => d.Id));
 		Assert.AreEqual(0, UI.Field<FlowChart>(f, "_fc").Objects.Count);
+		// A name with a slash gives a file name without it, and the save reports success.
+		AddDiagram("A/B");
+		Assert.IsTrue(p.Save());
+		Assert.IsTrue(File.Exists("Demo/AB.cdg"));
 	}
 
 	[Test]
