@@ -102,6 +102,11 @@ namespace SWDesigner
 			{
 				components.Dispose();
 			}
+			if( disposing )
+			{
+				_fntIface.Dispose();
+				_fntEnum.Dispose();
+			}
 			base.Dispose( disposing );
 		}
 
