@@ -85,6 +85,30 @@ public class SWDesignerTests
 		Assert.AreEqual(2, main.MdiChildren.Length);
 		Assert.AreEqual(new[] { "Main", "Main0" }, Array.ConvertAll(p.Diagrams, d => d.Id));
 		Assert.AreEqual(0, UI.Field<FlowChart>(f, "_fc").Objects.Count);
+		// A name with a slash gives a file name without it, and the save reports success.
+		AddDiagram("A/B");
+		Assert.IsTrue(p.Save());
+		Assert.IsTrue(File.Exists("Demo/AB.cdg"));
+	}
+
+	[Test]
+	public void CancelAtSavePromptKeepsProject()
+	{
+		Project p = NewProject();
+		DiagramForm f = AddDiagram("Main");
+		Menu("_menuSave_Click");
+		Click(f, "_btnNewClass");
+		TreeView tv = UI.Field<TreeView>(main, "_tvProject");
+		UI.Field<OpenFileDialog>(main, "_dlgOpen").FileName = Path.GetFullPath("Demo/Project.cdp");
+		// The save prompt opens after the dialog has closed; Cancel there keeps the project.
+		UI.OnDialog(d => { d.FormClosed += delegate { Press("Cancel"); }; d.AcceptButton.PerformClick(); });
+		Menu("_menuOpen_Click");
+		Assert.AreSame(p, UI.Field<Project>(main, "_project"));
+		Assert.AreEqual(1, tv.Nodes[0].Nodes.Count);
+		UI.OnDialog(d => { UI.Field<TextBox>(d, "_tbTitle").Text = "Other"; d.FormClosed += delegate { Press("Cancel"); }; ((Button)d.AcceptButton).PerformClick(); });
+		Menu("_menuNew_Click");
+		Assert.AreSame(p, UI.Field<Project>(main, "_project"));
+		Assert.IsTrue(p.IsModified);
 	}
 
 	[Test]
@@ -193,6 +217,16 @@ public class SWDesignerTests
 		Answer("_tbName", "Core");
 		Menu("_cmenuRename_Click");
 		Assert.AreEqual("Class diagram - [Core]", main.ActiveMdiChild.Text);
+		// An empty name is saved as an empty element, and the chart still loads after it.
+		Answer("_tbName", "");
+		Menu("_cmenuRename_Click");
+		Menu("_menuSave_Click");
+		Menu("_menuClose_Click");
+		UI.OnDialog(d => d.AcceptButton.PerformClick());
+		Menu("_menuOpen_Click");
+		tv.SelectedNode = tv.Nodes[0].Nodes[0];
+		UI.Call(main, "_tvProject_KeyDown", tv, new KeyEventArgs(Keys.Enter));
+		Assert.AreEqual(2, UI.Field<FlowChart>(main.ActiveMdiChild, "_fc").Tables.Count);
 		Press("Yes");
 		Menu("_menuDelete_Click");
 		Assert.AreEqual(0, tv.Nodes[0].Nodes.Count + main.MdiChildren.Length);
