@@ -383,7 +383,8 @@ namespace SWDesigner
 			if(d.ShowDialog(this) == DialogResult.OK)
 			{
 				// create unique name
-				string diagName = Tools.FixFileName(d.DiagramName);
+				string fileName = Tools.FixFileName(d.DiagramName);
+				string diagName = fileName;
 				int dCnt = 0;
 				bool nameexists;
 				do
@@ -401,7 +402,7 @@ namespace SWDesigner
 						break;
 
 					// Suffixes start at 0. If "Main" and "Main0" exist, the Id becomes "Main1".
-					diagName = Tools.FixFileName(d.DiagramName) + dCnt.ToString();
+					diagName = fileName + dCnt.ToString();
 					dCnt++;
 				}while(nameexists == true);
 
