@@ -125,7 +125,7 @@ Public Class Form1
         Next
 
         dbChartAdapter.InsertCommand.Parameters.Clear()
-        dbChartAdapter.InsertCommand.Parameters.Add("FlowChart", CObj(fcx.SaveToString(True)))
+        dbChartAdapter.InsertCommand.Parameters.Add("FlowChart", fcx.SaveToString(True))
         dbChartAdapter.InsertCommand.ExecuteNonQuery()
 
         dbConn.Close()
