@@ -118,9 +118,8 @@ Public Class Form1
             b.Picture = Nothing
             Dim p As Person = CType(b.Tag, Person)
             p.Photo = Nothing
-            ' Person is a structure, since its fields are set without New, so p is a copy. The
-            ' edited copy must be written back to Tag or the change is lost. The same applies at
-            ' every other Tag assignment.
+            ' Person is a structure, so p is a copy. The edited copy must be written back to Tag
+            ' or the change is lost. The same applies at every other Tag assignment.
             b.Tag = p
         Next
 
