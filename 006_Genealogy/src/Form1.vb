@@ -118,14 +118,13 @@ Public Class Form1
             b.Picture = Nothing
             Dim p As Person = CType(b.Tag, Person)
             p.Photo = Nothing
-            ' Person is a structure, since its fields are set without New, so p is a copy. The
-            ' edited copy must be written back to Tag or the change is lost. The same applies at
-            ' every other Tag assignment.
+            ' Person is a structure, so p is a copy. The edited copy must be written back to Tag
+            ' or the change is lost. The same applies at every other Tag assignment.
             b.Tag = p
         Next
 
         dbChartAdapter.InsertCommand.Parameters.Clear()
-        dbChartAdapter.InsertCommand.Parameters.Add("FlowChart", CObj(fcx.SaveToString(True)))
+        dbChartAdapter.InsertCommand.Parameters.Add("FlowChart", fcx.SaveToString(True))
         dbChartAdapter.InsertCommand.ExecuteNonQuery()
 
         dbConn.Close()
