@@ -13,7 +13,7 @@ namespace Controls
 		private MindFusion.FlowChartX.Ruler ruler1;
 		private MindFusion.FlowChartX.FlowChart flowChart1;
 
-		private OverviewForm _form;
+		private OverviewForm _overview;
 
 		private System.ComponentModel.Container components = null;
 
@@ -23,12 +23,12 @@ namespace Controls
 
 			// The overview is created after InitializeComponent so that flowChart1 already exists
 			// when it is handed to the overview.
-			_form = new OverviewForm();
-			_form.SetDocument(this.flowChart1);
+			_overview = new OverviewForm();
+			_overview.SetDocument(this.flowChart1);
 			// Owning the overview keeps it above this window and closes and minimizes it along
 			// with this window.
-			_form.Owner = this;
-			_form.Show();
+			_overview.Owner = this;
+			_overview.Show();
 		}
 
 		protected override void Dispose( bool disposing )

@@ -26,7 +26,7 @@ public class ControlsTests
 	[TearDown]
 	public void Close() { form.Dispose(); }
 
-	Overview OverviewOf() { return UI.Field<Overview>(UI.Field<Form>(form, "_form"), "overview1"); }
+	Overview OverviewOf() { return UI.Field<Overview>(UI.Field<Form>(form, "_overview"), "overview1"); }
 
 	[Test]
 	public void StartShowsScalesAShapeButtonPerShapeAndTheOverview()
