@@ -246,14 +246,14 @@ Public Class Form1
 	''' <summary>
 	''' Returns -1 when the node isn't selected.
 	''' </summary>
-	Private Function indexInSelection(ByVal fcx As FlowChart, ByVal chartNode As Node) As Int32
-		If Not fcx.Selection.Objects.Contains(chartNode) Then
+	Private Function indexInSelection(ByVal chart As FlowChart, ByVal chartNode As Node) As Int32
+		If Not chart.Selection.Objects.Contains(chartNode) Then
 			Return -1
 		End If
 
 		Dim i As Int32
-		For i = 0 To fcx.Objects.Count - 1
-			If fcx.Selection.Objects(i) Is chartNode Then
+		For i = 0 To chart.Objects.Count - 1
+			If chart.Selection.Objects(i) Is chartNode Then
 				Return i
 			End If
 		Next
