@@ -129,19 +129,13 @@ Public Class Form1
 			obj = clipboard(i)
 
 			If TypeOf (obj) Is Box Then
-				Dim boxCopy As Box
-
 				' Boxes and tables get copies here. Arrows are rebuilt below, and any other item
 				' stays the original object.
-				boxCopy = New Box(CType(obj, Box))
-				clipboard(i) = boxCopy
+				clipboard(i) = New Box(CType(obj, Box))
 			End If
 
 			If TypeOf (obj) Is Table Then
-				Dim tbl As Table
-
-				tbl = New Table(CType(obj, Table))
-				clipboard(i) = tbl
+				clipboard(i) = New Table(CType(obj, Table))
 			End If
 		Next
 
