@@ -78,7 +78,7 @@ Public Class Form1
 
 				' copy to clipboard presentation of the items
 				clipCopy(exportHelper)
-				' paste the items back into the docufent
+				' paste the items back into the document
 				clipPaste(fcx)
 			Catch ex As System.IO.FileLoadException
 				MessageBox.Show(ex.Message)
