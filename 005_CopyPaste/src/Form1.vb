@@ -78,7 +78,7 @@ Public Class Form1
 
 				' copy to clipboard presentation of the items
 				clipCopy(exportHelper)
-				' paste the items back into the docufent
+				' paste the items back into the document
 				clipPaste(fcx)
 			Catch ex As System.IO.FileLoadException
 				MessageBox.Show(ex.Message)
@@ -129,19 +129,13 @@ Public Class Form1
 			obj = clipboard(i)
 
 			If TypeOf (obj) Is Box Then
-				Dim boxCopy As Box
-
 				' Boxes and tables get copies here. Arrows are rebuilt below, and any other item
 				' stays the original object.
-				boxCopy = New Box(CType(obj, Box))
-				clipboard(i) = boxCopy
+				clipboard(i) = New Box(CType(obj, Box))
 			End If
 
 			If TypeOf (obj) Is Table Then
-				Dim tbl As Table
-
-				tbl = New Table(CType(obj, Table))
-				clipboard(i) = tbl
+				clipboard(i) = New Table(CType(obj, Table))
 			End If
 		Next
 
@@ -246,14 +240,14 @@ Public Class Form1
 	''' <summary>
 	''' Returns -1 when the node isn't selected.
 	''' </summary>
-	Private Function indexInSelection(ByVal fcx As FlowChart, ByVal chartNode As Node) As Int32
-		If Not fcx.Selection.Objects.Contains(chartNode) Then
+	Private Function indexInSelection(ByVal chart As FlowChart, ByVal chartNode As Node) As Int32
+		If Not chart.Selection.Objects.Contains(chartNode) Then
 			Return -1
 		End If
 
 		Dim i As Int32
-		For i = 0 To fcx.Objects.Count - 1
-			If fcx.Selection.Objects(i) Is chartNode Then
+		For i = 0 To chart.Objects.Count - 1
+			If chart.Selection.Objects(i) Is chartNode Then
 				Return i
 			End If
 		Next
