@@ -90,7 +90,6 @@ namespace SWDesigner
 			}
 			
 			_modified = false;
-			// Both outcomes return a result that the callers shown ignore.
 			return true;
 		}
 
