@@ -124,7 +124,7 @@ namespace SWDesigner
 
 			if ( _cbZoom.SelectedIndex == -1 ) return;
 
-			_fc.ZoomFactor = (float)vals[_cbZoom.SelectedIndex];
+			_fc.ZoomFactor = vals[_cbZoom.SelectedIndex];
 		}
 
 		private void _btnNewClass_Click(object sender, System.EventArgs e)
