@@ -38,8 +38,7 @@ namespace SWDesigner
 		{
 			// Overwrites <folder><id>.cdg. Folder must end with a separator. Encoding.Default is
 			// the system ANSI code page.
-			string filename = folder + _id + ".cdg";
-			XmlWriter writer = new XmlTextWriter(filename, Encoding.Default);
+			XmlWriter writer = new XmlTextWriter(folder + _id + ".cdg", Encoding.Default);
 			try
 			{
 				writer.WriteStartDocument(true);

@@ -280,8 +280,7 @@ namespace SWDesigner
 			}
 
 			// The root "Project" node is kept; only its diagram children are removed.
-			TreeNode root = _tvProject.Nodes[0];
-			root.Nodes.Clear();
+			_tvProject.Nodes[0].Nodes.Clear();
 
 			_project = null;
 
