@@ -141,8 +141,8 @@ namespace TreeLayoutSample
 
 		private void fc_DragOver(object sender, System.Windows.Forms.DragEventArgs e)
 		{    
-            Point cp1 = fc.PointToClient(new Point(e.X, e.Y));
-            PointF pp = fc.ClientToDoc(cp1);
+            Point cp = fc.PointToClient(new Point(e.X, e.Y));
+            PointF pp = fc.ClientToDoc(cp);
 			Box box = fc.GetBoxAt(pp);
             if (box != null)
             {
