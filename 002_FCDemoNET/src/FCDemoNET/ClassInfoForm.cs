@@ -577,10 +577,10 @@ namespace FCDemoNET
 				_editedClass[0, y].Text = "<b>Properties</b>";
 				_editedClass.Rows[y].Header = true;
 				++y;
-				foreach (string method in _propertyList.Items)
+				foreach (string property in _propertyList.Items)
 				{
 					_editedClass[0, y].PicturePos = MindFusion.FlowChartX.ImageAlign.ImageBefore;
-					_editedClass[1, y].Text = method;
+					_editedClass[1, y].Text = property;
 					++y;
 				}
 			}

@@ -58,7 +58,7 @@ namespace FCDemoNET
 					shadow.Inflate(2, 2);
 					g.DrawImage(_shadow, shadow);
 				}
-				g.DrawImage(_tImage, rect);
+				g.DrawImage(_tintedImage, rect);
 				g.DrawRectangle(_pen, rect.X, rect.Y, rect.Width, rect.Height);
 				// The text goes over the texture.
 				using (System.Drawing.SolidBrush text = new System.Drawing.SolidBrush(e.Box.TextColor))

@@ -188,12 +188,12 @@ namespace FCDemoNET
             foreach (MindFusion.FlowChartX.Arrow link in _flowChart.Arrows)
             {
                 float linkMix = (float)(link.Tag);
-                float destMix = (float)(link.Origin.Tag);
+                float originMix = (float)(link.Origin.Tag);
 
                 // A link fills when it is already partway filled, or when it is empty and its
                 // origin is full. Filling therefore spreads out from full vessels one link at a
                 // time. Each tick adds a random amount in [0, 3).
-                if ((linkMix < 100 && linkMix > 0) || (linkMix == 0 && destMix == 100))
+                if ((linkMix < 100 && linkMix > 0) || (linkMix == 0 && originMix == 100))
                 {
                     updated = true;
                     linkMix += (float)_random.NextDouble() * 3;

@@ -741,8 +741,8 @@ namespace FCDemoNET
 
 			if (dlg.ShowDialog(this) == DialogResult.OK)
 			{
-				Table a = _flowChart.CreateTable(10, 10, 20, 30);
-				a.Caption = dlg.TableName;					
+				Table table = _flowChart.CreateTable(10, 10, 20, 30);
+				table.Caption = dlg.TableName;					
 			}
 		}
 

@@ -27,7 +27,7 @@ namespace FCDemoNET
 		private System.Drawing.Pen _shadowPen = null;
 
 		// used for owner drawn objects sample
-		private Bitmap _tImage = null, _sImage = null;
+		private Bitmap _tintedImage = null, _shadowImage = null;
 		private Image _controlContents = null;
 
 		// application path
@@ -175,21 +175,21 @@ namespace FCDemoNET
 			_pen = new System.Drawing.Pen(new System.Drawing.TextureBrush(_backgroundImageList3.Images[0]), 2);
 			_shadowPen = new System.Drawing.Pen(Color.Black, 2);
 
-			_tImage = new Bitmap( _backgroundImageList3.Images[0] );
-			_sImage = new Bitmap( _backgroundImageList3.Images[0] );
-			for(int x=0; x != _tImage.Width; ++x)
+			_tintedImage = new Bitmap( _backgroundImageList3.Images[0] );
+			_shadowImage = new Bitmap( _backgroundImageList3.Images[0] );
+			for(int x=0; x != _tintedImage.Width; ++x)
 			{
-				for(int y=0; y != _tImage.Height; ++y)
+				for(int y=0; y != _tintedImage.Height; ++y)
 				{
-					Color pixel = _tImage.GetPixel(x, y);
+					Color pixel = _tintedImage.GetPixel(x, y);
 					// The tinted copy keeps the colours at alpha 200; the shadow copy is a gray at
 					// alpha 100 built from the plain average of R, G and B. For a pixel
 					// (90,120,150), avg = 120, so the gray is (100,120,120,120).
 					Color newPixel = Color.FromArgb( 200, pixel.R, pixel.G, pixel.B );
-					_tImage.SetPixel( x, y, newPixel );
+					_tintedImage.SetPixel( x, y, newPixel );
 					int avg = (pixel.R + pixel.G + pixel.B)/3;
 					Color gray = Color.FromArgb( 100, avg, avg, avg );
-					_sImage.SetPixel( x, y, gray );
+					_shadowImage.SetPixel( x, y, gray );
 				}
 			}
 

@@ -335,9 +335,9 @@ namespace MindFusion.Controls
 			if (rectHeight == 0)
 				return Rectangle.Empty;
 
-			float a = rectWidth / rectHeight;
+			float aspectRect = rectWidth / rectHeight;
 			float aspectPict = (float)pictWidth / pictHeight;
-			float diff = a - aspectPict;
+			float diff = aspectRect - aspectPict;
 			if (diff > 0)
 			{
 				pictHeight = (int)(rectHeight);
@@ -365,21 +365,21 @@ namespace MindFusion.Controls
 
 		public class Page
 		{
-			private static Random _r = new Random();
+			private static Random _random = new Random();
 
 			public Page()
 			{
 				_image = null;
 				_text = "";
 				// Random tilt from -2 up to, but not including, 2 degrees.
-				_angle = (float)_r.NextDouble() * 4 - 2;
+				_angle = (float)_random.NextDouble() * 4 - 2;
 			}
 
 			public Page(Image image, string text)
 			{
 				_image = image;
 				_text = text;
-				_angle = (float)_r.NextDouble() * 4 - 2;
+				_angle = (float)_random.NextDouble() * 4 - 2;
 			}
 
 			public Image Image
