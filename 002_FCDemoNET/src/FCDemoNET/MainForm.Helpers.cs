@@ -85,10 +85,10 @@ namespace FCDemoNET
 			BinaryWriter binWriter = new BinaryWriter( stream );
 			if (image == null)
 			{
-				binWriter.Write( (int)0 );
+				binWriter.Write( 0 );
 				return;
 			}
-			binWriter.Write( (int)1 );
+			binWriter.Write( 1 );
 			string tempFile = System.IO.Path.GetTempFileName();
 			image.Save( tempFile );
 			FileStream fileStream = File.OpenRead( tempFile );
@@ -114,8 +114,7 @@ namespace FCDemoNET
 				int length = binReader.ReadInt32();
 				byte[] data = binReader.ReadBytes( length );
 				MemoryStream memoryStream = new MemoryStream( data );
-				Image image = Image.FromStream( memoryStream );
-				return image;
+				return Image.FromStream( memoryStream );
 			}
 			return null;
 		}

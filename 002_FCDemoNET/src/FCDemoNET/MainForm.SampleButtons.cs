@@ -507,7 +507,7 @@ namespace FCDemoNET
 		    {
 			    return;
 		    }
-            MindFusion.FlowChartX.Box	box	=	(MindFusion.FlowChartX.Box)_flowChart.Selection.Boxes[0];
+            MindFusion.FlowChartX.Box	box	=	_flowChart.Selection.Boxes[0];
            
             // init the colls
             MindFusion.FlowChartX.BoxCollection	visitedNodes	=	new MindFusion.FlowChartX.BoxCollection();
@@ -522,7 +522,7 @@ namespace FCDemoNET
 		    {
 			    return;
 		    }
-            MindFusion.FlowChartX.Box	box	=	(MindFusion.FlowChartX.Box)_flowChart.Selection.Boxes[0];
+            MindFusion.FlowChartX.Box	box	=	_flowChart.Selection.Boxes[0];
 
             MindFusion.FlowChartX.BoxCollection	visitedNodes	=	new MindFusion.FlowChartX.BoxCollection();
             VisitPredecessors(box, visitedNodes);
@@ -573,8 +573,7 @@ namespace FCDemoNET
                     MindFusion.FlowChartX.Box patientName	= _flowChart.CreateBox(x+2, y+1, 40, 5);
                     patientName.Text	=	addPatientForm.PatientName;
                     patientName.Transparent	=	true;
-                    Font	font	=	_flowChart.Font;
-                    patientName.Font	=	new Font(font.FontFamily, 3.8F, FontStyle.Bold, GraphicsUnit.World);
+                    patientName.Font	=	new Font(_flowChart.Font.FontFamily, 3.8F, FontStyle.Bold, GraphicsUnit.World);
                     patientName.Locked	=	true;
 
                     // notes table

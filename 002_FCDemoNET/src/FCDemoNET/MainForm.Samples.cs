@@ -177,7 +177,7 @@ namespace FCDemoNET
 
 						cap.Locked = true;
 						cap.Transparent = true;
-						cap.Text = (String)_textEdit.Text;
+						cap.Text = _textEdit.Text;
 					}
 				}
 			}
@@ -691,8 +691,7 @@ namespace FCDemoNET
 		{
 			if (_openXMLFileDialog.ShowDialog() == DialogResult.OK)
 			{
-				string filename = _openXMLFileDialog.FileName;
-				LoadXML(filename);
+				LoadXML(_openXMLFileDialog.FileName);
 			}
 		}
 

@@ -425,8 +425,7 @@ namespace FCDemoNET
 			// it is.
 			if (oldFont.Unit != GraphicsUnit.World)
 			{
-				System.Drawing.Font newFont = new Font( oldFont.FontFamily, oldFont.Size, oldFont.Style, GraphicsUnit.World );
-				_flowChart.Font = newFont;
+				_flowChart.Font = new Font( oldFont.FontFamily, oldFont.Size, oldFont.Style, GraphicsUnit.World );
 			}
 		}
 
@@ -485,7 +484,7 @@ namespace FCDemoNET
 
 			if ( node.NodeType == XmlNodeType.Text )
 			{
-				child.Text = (string)node.Value; 
+				child.Text = node.Value; 
  				child.FillColor = Color.LightYellow;
 			}
 			else 
@@ -499,7 +498,7 @@ namespace FCDemoNET
 			yIndent += 8;
 
 			if ( parent != null  )
-				_flowChart.CreateArrow((Node)parent, (Node)child);
+				_flowChart.CreateArrow(parent, child);
 
 			foreach( XmlNode subNode in node.ChildNodes )
 				DrawXMLNode( xIndent + 25, child, subNode );		

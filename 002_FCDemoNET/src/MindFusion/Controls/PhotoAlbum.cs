@@ -336,7 +336,7 @@ namespace MindFusion.Controls
 				return Rectangle.Empty;
 
 			float aspectRect = rectWidth / rectHeight;
-			float aspectPict = (float)pictWidth / pictHeight;
+			float aspectPict = pictWidth / pictHeight;
 			float diff = aspectRect - aspectPict;
 			if (diff > 0)
 			{
