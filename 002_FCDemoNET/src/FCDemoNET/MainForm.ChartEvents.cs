@@ -272,8 +272,7 @@ namespace FCDemoNET
 			DragPicture(_picture13, new SizeF(10, 22));
 		}
 
-		// Wired to _picture14.
-		private void OnPicture15MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
+		private void OnPicture14MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
 		{
 			DragPicture(_picture14, new SizeF(10, 22));
 		}

@@ -538,12 +538,12 @@ namespace FCDemoNET
 			_flowChart.UndoManager.History.Capacity = 200;
 		}
 		
-		private void menuItem1_Click(object sender, System.EventArgs e)
+		private void OnSaveRich(object sender, System.EventArgs e)
 		{
 			Clipboard.SetDataObject(_sourceCode.Rtf, true);
 		}
 
-		private void menuItem2_Click(object sender, System.EventArgs e)
+		private void OnSaveXml(object sender, System.EventArgs e)
 		{
 			XmlNode node = GetCurrentXmlSourceNode();
 			if (node != null)

@@ -820,7 +820,7 @@ namespace FCDemoNET
 			this._menuSaveRich.Shortcut = System.Windows.Forms.Shortcut.CtrlShift0;
 			this._menuSaveRich.Text = "save rich edit source text";
 			this._menuSaveRich.Visible = false;
-			this._menuSaveRich.Click += new System.EventHandler(this.menuItem1_Click);
+			this._menuSaveRich.Click += new System.EventHandler(this.OnSaveRich);
 			// 
 			// _menuSaveXml
 			// 
@@ -828,7 +828,7 @@ namespace FCDemoNET
 			this._menuSaveXml.Shortcut = System.Windows.Forms.Shortcut.CtrlShiftS;
 			this._menuSaveXml.Text = "save xml source";
 			this._menuSaveXml.Visible = false;
-			this._menuSaveXml.Click += new System.EventHandler(this.menuItem2_Click);
+			this._menuSaveXml.Click += new System.EventHandler(this.OnSaveXml);
 			// 
 			// _descriptionPanel
 			// 
@@ -1279,7 +1279,7 @@ namespace FCDemoNET
 			this._picture14.Name = "_picture14";
 			this._picture14.Size = new System.Drawing.Size(48, 56);
 			this._picture14.TabIndex = 0;
-			this._picture14.MouseDown += new System.Windows.Forms.MouseEventHandler(this.OnPicture15MouseDown);
+			this._picture14.MouseDown += new System.Windows.Forms.MouseEventHandler(this.OnPicture14MouseDown);
 			// 
 			// _picture13
 			// 
