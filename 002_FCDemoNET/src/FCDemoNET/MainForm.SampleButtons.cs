@@ -276,7 +276,7 @@ namespace FCDemoNET
             }
 
             int i, intensity;
-            for (i = _tracePathStep - 1; i >= _tracePathStep - 3; i--)
+            for (i = _tracePathStep - 1; i >= _tracePathStep - _tracePathDisp; i--)
             {
                 if (i >= 0 && i < _tracePath.Count)
                 { 
@@ -285,13 +285,13 @@ namespace FCDemoNET
                     // The fade depends on the distance d = step - i, which is 1 to 3. For d=1 the
                     // intensity is 191 and the width 0.4. For d=2 it is 127 and 0.3. For d=3 it is
                     // 63 and 0.2.
-                    intensity = ((3 - (_tracePathStep - i) + 1) * 255) / 4;
+                    intensity = ((_tracePathDisp - (_tracePathStep - i) + 1) * 255) / 4;
                     arrow.PenColor = Color.FromArgb(intensity, 0, 0);
                     arrow.PenWidth = Math.Max(0f, 0.5f - 0.1f * (_tracePathStep - i));
                 }
             }
 
-            int prevIndex = _tracePathStep - 3 - 1;
+            int prevIndex = _tracePathStep - _tracePathDisp - 1;
             if (prevIndex >= 0 && prevIndex < _tracePath.Count) 
             {
                 arrow = _tracePath[prevIndex];
@@ -302,7 +302,7 @@ namespace FCDemoNET
 
             // The step runs three past the end so the tail can fade off the last arrows. The
             // increment below still runs on the final tick.
-            if (_tracePathStep >= _tracePath.Count + 3)
+            if (_tracePathStep >= _tracePath.Count + _tracePathDisp)
             {
                 _tracePathTimer.Stop();
             }
