@@ -223,13 +223,13 @@ namespace FCDemoNET
                         {
                             updated = true;
 
-                            Color color1 = ((MindFusion.FlowChartX.Box)link.Origin).FillColor;
-                            Color color2 = box.FillColor;
+                            Color originColor = ((MindFusion.FlowChartX.Box)link.Origin).FillColor;
+                            Color boxColor = box.FillColor;
 
                             float linkWeight = 0.5f;
-                            int r = (int)(color2.R * boxMix / (boxMix + linkWeight) + color1.R * linkWeight / (boxMix + linkWeight));
-                            int g = (int)(color2.G * boxMix / (boxMix + linkWeight) + color1.G * linkWeight / (boxMix + linkWeight));
-                            int b = (int)(color2.B * boxMix / (boxMix + linkWeight) + color1.B * linkWeight / (boxMix + linkWeight));
+                            int r = (int)(boxColor.R * boxMix / (boxMix + linkWeight) + originColor.R * linkWeight / (boxMix + linkWeight));
+                            int g = (int)(boxColor.G * boxMix / (boxMix + linkWeight) + originColor.G * linkWeight / (boxMix + linkWeight));
+                            int b = (int)(boxColor.B * boxMix / (boxMix + linkWeight) + originColor.B * linkWeight / (boxMix + linkWeight));
 
                             box.FillColor = Color.FromArgb(r, g, b);
 
