@@ -188,12 +188,12 @@ namespace FCDemoNET
             foreach (MindFusion.FlowChartX.Arrow link in _flowChart.Arrows)
             {
                 float linkMix = (float)(link.Tag);
-                float destMix = (float)(link.Origin.Tag);
+                float originMix = (float)(link.Origin.Tag);
 
                 // A link fills when it is already partway filled, or when it is empty and its
                 // origin is full. Filling therefore spreads out from full vessels one link at a
                 // time. Each tick adds a random amount in [0, 3).
-                if ((linkMix < 100 && linkMix > 0) || (linkMix == 0 && destMix == 100))
+                if ((linkMix < 100 && linkMix > 0) || (linkMix == 0 && originMix == 100))
                 {
                     updated = true;
                     linkMix += (float)_random.NextDouble() * 3;
@@ -223,13 +223,13 @@ namespace FCDemoNET
                         {
                             updated = true;
 
-                            Color color1 = ((MindFusion.FlowChartX.Box)link.Origin).FillColor;
-                            Color color2 = box.FillColor;
+                            Color originColor = ((MindFusion.FlowChartX.Box)link.Origin).FillColor;
+                            Color boxColor = box.FillColor;
 
                             float linkWeight = 0.5f;
-                            int r = (int)(color2.R * boxMix / (boxMix + linkWeight) + color1.R * linkWeight / (boxMix + linkWeight));
-                            int g = (int)(color2.G * boxMix / (boxMix + linkWeight) + color1.G * linkWeight / (boxMix + linkWeight));
-                            int b = (int)(color2.B * boxMix / (boxMix + linkWeight) + color1.B * linkWeight / (boxMix + linkWeight));
+                            int r = (int)(boxColor.R * boxMix / (boxMix + linkWeight) + originColor.R * linkWeight / (boxMix + linkWeight));
+                            int g = (int)(boxColor.G * boxMix / (boxMix + linkWeight) + originColor.G * linkWeight / (boxMix + linkWeight));
+                            int b = (int)(boxColor.B * boxMix / (boxMix + linkWeight) + originColor.B * linkWeight / (boxMix + linkWeight));
 
                             box.FillColor = Color.FromArgb(r, g, b);
 
@@ -276,7 +276,7 @@ namespace FCDemoNET
             }
 
             int i, intensity;
-            for (i = _tracePathStep - 1; i >= _tracePathStep - 3; i--)
+            for (i = _tracePathStep - 1; i >= _tracePathStep - _tracePathDisp; i--)
             {
                 if (i >= 0 && i < _tracePath.Count)
                 { 
@@ -285,13 +285,13 @@ namespace FCDemoNET
                     // The fade depends on the distance d = step - i, which is 1 to 3. For d=1 the
                     // intensity is 191 and the width 0.4. For d=2 it is 127 and 0.3. For d=3 it is
                     // 63 and 0.2.
-                    intensity = ((3 - (_tracePathStep - i) + 1) * 255) / 4;
+                    intensity = ((_tracePathDisp - (_tracePathStep - i) + 1) * 255) / 4;
                     arrow.PenColor = Color.FromArgb(intensity, 0, 0);
                     arrow.PenWidth = Math.Max(0f, 0.5f - 0.1f * (_tracePathStep - i));
                 }
             }
 
-            int prevIndex = _tracePathStep - 3 - 1;
+            int prevIndex = _tracePathStep - _tracePathDisp - 1;
             if (prevIndex >= 0 && prevIndex < _tracePath.Count) 
             {
                 arrow = _tracePath[prevIndex];
@@ -302,7 +302,7 @@ namespace FCDemoNET
 
             // The step runs three past the end so the tail can fade off the last arrows. The
             // increment below still runs on the final tick.
-            if (_tracePathStep >= _tracePath.Count + 3)
+            if (_tracePathStep >= _tracePath.Count + _tracePathDisp)
             {
                 _tracePathTimer.Stop();
             }
@@ -507,7 +507,7 @@ namespace FCDemoNET
 		    {
 			    return;
 		    }
-            MindFusion.FlowChartX.Box	box	=	(MindFusion.FlowChartX.Box)_flowChart.Selection.Boxes[0];
+            MindFusion.FlowChartX.Box	box	=	_flowChart.Selection.Boxes[0];
            
             // init the colls
             MindFusion.FlowChartX.BoxCollection	visitedNodes	=	new MindFusion.FlowChartX.BoxCollection();
@@ -522,7 +522,7 @@ namespace FCDemoNET
 		    {
 			    return;
 		    }
-            MindFusion.FlowChartX.Box	box	=	(MindFusion.FlowChartX.Box)_flowChart.Selection.Boxes[0];
+            MindFusion.FlowChartX.Box	box	=	_flowChart.Selection.Boxes[0];
 
             MindFusion.FlowChartX.BoxCollection	visitedNodes	=	new MindFusion.FlowChartX.BoxCollection();
             VisitPredecessors(box, visitedNodes);
@@ -573,8 +573,7 @@ namespace FCDemoNET
                     MindFusion.FlowChartX.Box patientName	= _flowChart.CreateBox(x+2, y+1, 40, 5);
                     patientName.Text	=	addPatientForm.PatientName;
                     patientName.Transparent	=	true;
-                    Font	font	=	_flowChart.Font;
-                    patientName.Font	=	new Font(font.FontFamily, 3.8F, FontStyle.Bold, GraphicsUnit.World);
+                    patientName.Font	=	new Font(_flowChart.Font.FontFamily, 3.8F, FontStyle.Bold, GraphicsUnit.World);
                     patientName.Locked	=	true;
 
                     // notes table

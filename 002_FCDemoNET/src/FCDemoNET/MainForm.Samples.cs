@@ -177,7 +177,7 @@ namespace FCDemoNET
 
 						cap.Locked = true;
 						cap.Transparent = true;
-						cap.Text = (String)_textEdit.Text;
+						cap.Text = _textEdit.Text;
 					}
 				}
 			}
@@ -691,8 +691,7 @@ namespace FCDemoNET
 		{
 			if (_openXMLFileDialog.ShowDialog() == DialogResult.OK)
 			{
-				string filename = _openXMLFileDialog.FileName;
-				LoadXML(filename);
+				LoadXML(_openXMLFileDialog.FileName);
 			}
 		}
 
@@ -741,8 +740,8 @@ namespace FCDemoNET
 
 			if (dlg.ShowDialog(this) == DialogResult.OK)
 			{
-				Table a = _flowChart.CreateTable(10, 10, 20, 30);
-				a.Caption = dlg.TableName;					
+				Table table = _flowChart.CreateTable(10, 10, 20, 30);
+				table.Caption = dlg.TableName;					
 			}
 		}
 

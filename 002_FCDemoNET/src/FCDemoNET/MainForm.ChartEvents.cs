@@ -58,7 +58,7 @@ namespace FCDemoNET
 					shadow.Inflate(2, 2);
 					g.DrawImage(_shadow, shadow);
 				}
-				g.DrawImage(_tImage, rect);
+				g.DrawImage(_tintedImage, rect);
 				g.DrawRectangle(_pen, rect.X, rect.Y, rect.Width, rect.Height);
 				// The text goes over the texture.
 				using (System.Drawing.SolidBrush text = new System.Drawing.SolidBrush(e.Box.TextColor))
@@ -272,8 +272,7 @@ namespace FCDemoNET
 			DragPicture(_picture13, new SizeF(10, 22));
 		}
 
-		// Wired to _picture14.
-		private void OnPicture15MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
+		private void OnPicture14MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
 		{
 			DragPicture(_picture14, new SizeF(10, 22));
 		}
