@@ -330,11 +330,14 @@ public class FCDemoSamplesTests : FCDemoFixture
 		Assert.AreEqual(new Size(48, 36), records[0].PhotoAlbum.Pages[0].Image.Size);
 		Assert.IsTrue(records[2].Host.Visible && UI.Field<CheckBox>(records[2], "_albumCheck").Checked);
 
-		// Removing the shown first page shows the page that took its place.
+		// Removing the shown first page shows the page that took its place; an emptied album shows none.
 		var photos = records[0].PhotoAlbum;
 		photos.CurrentPage = 0;
 		photos.Pages.Remove(photos.Pages[0]);
 		Assert.AreEqual(0, photos.CurrentPage);
+		while (photos.Pages.Count > 0)
+			photos.Pages.Remove(photos.Pages[0]);
+		Assert.AreEqual(-1, photos.CurrentPage);
 	}
 
 	[Test]

@@ -57,10 +57,15 @@ namespace MindFusion.Controls
 			e.Page.Changed -= new PageChanged(OnPageChanged);
 
 			// if the removed page was before the current page, update the current 
-			// page position; when the removed page was the first and current one, the page
-			// that took its place becomes current (none when the album is now empty)
+			// page position
 			if (e.Position <= _currentPage)
-				CurrentPage = Math.Max(0, _currentPage - 1);
+			{
+				CurrentPage -= 1;
+				// the removed page was the first and current one: the page that took its
+				// place becomes current (none when the album is now empty)
+				if (_currentPage == -1)
+					CurrentPage = 0;
+			}
 		}
 
 		void OnPagesCleared(object sender, EventArgs e)
